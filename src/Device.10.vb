@@ -93,7 +93,7 @@ Partial Public Class Device
                             m_StdAccess = packet1.Value("Country\StdAccess", "")
                             m_DialingRule = packet1.Value("Area\DialingRule", "")
                             m_OverlayCode = packet1.Value("Area\OverlayCode", "")
-                            m_LocalAreas = packet1.Value("Area\OverlayCode", "")
+                            m_LocalAreas = packet1.Value("Area\LocalAreas", "")
 
                             m_Equipment.SetProperty("International", m_InternationalAccess)
                             m_Equipment.SetProperty("Std", m_StdAccess)
@@ -110,7 +110,7 @@ Partial Public Class Device
                             AppendLog(QT("Area code:") & "  " & m_Location.Value("LocationArea") & " - " & QT("Location:" & m_Location.Value("Area\Name")))
                         End If
 
-                        Feature("LocationCheck")
+                        Feature("LocationCheck", "")
 
                         If m_Branding2.GetText("Licensing", "SERVICECHECK") = "SERVICECHECK" Then
                             Dim sCaption As String = ""

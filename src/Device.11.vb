@@ -471,7 +471,7 @@ errorHandler:
 
         sHostID = xConnection.HostId
 
-        Return SendCommand(m_Device, "RecordResume", sHostID)
+        Return SendCommand(m_Device, "RecordResume", sHostID, "", "")
 
 errorHandler:
 
@@ -500,7 +500,7 @@ errorHandler:
 
         sHostID = xConnection.HostId
 
-        Return SendCommand(m_Device, "RecordSuspend", sHostID)
+        Return SendCommand(m_Device, "RecordSuspend", sHostID, "", "")
 
 errorHandler:
 

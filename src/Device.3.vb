@@ -134,7 +134,30 @@ ErrHandler:
         Resume Next
     End Function
 
-    Public Function GetCalls(Filter As dbPacket, iMaxRows As Integer, iPageNo As Integer) As dbResult
+    Protected Function WordsOnly(Txt As String, Optional AllowComma As Boolean = False) As String
+        '========================================================================
+        '  This keeps the words of a text: letters and digits, one space between
+        '  words, and with AllowComma the commas that part the fields
+        '========================================================================
+        On Error GoTo ErrHandler
+        Dim Results As String = ""
+        Do While Len(Txt) <> 0
+            If Char.IsLetterOrDigit(Txt, 0) Then
+                Results = Results & Left(Txt, 1)
+            ElseIf AllowComma And Left(Txt, 1) = "," Then
+                Results = RTrim(Results) & ","
+            ElseIf Len(Results) > 0 And Right(Results, 1) <> " " And Right(Results, 1) <> "," Then
+                Results = Results & " "
+            End If
+            Txt = Mid(Txt, 2)
+        Loop
+        Return Trim(Results)
+ErrHandler:
+        Call DealError(Err.Description & "  @  Device.WordsOnly")
+        Resume Next
+    End Function
+
+    Public Function GetCalls(Filter As dbPacket, iMaxRows As Integer, iPageNo As Integer) As dbResult Implements IDeviceAll.GetCalls
         On Error GoTo ErrHandler
         ' When m_DevUc is set, its history is used instead of the local database.
         If m_DevUc Is Nothing = False Then
@@ -222,13 +245,13 @@ ErrHandler:
         ' "Complete(ConnectionId=12,HeldConnectionId=7)" the command becomes "Complete", ConnId
         ' "12" and HeldConnId "7". With no "ConnectionId=", the appended marker is found at the
         ' end and ConnId is empty.
-        Dim ConnId As String = Mid(sCommand, InStr(sCommand & "ConnectionId=", "ConnectionId=", 1) + 13)
+        Dim ConnId As String = Mid(sCommand, InStr(sCommand & "ConnectionId=", "ConnectionId=", CompareMethod.Text) + 13)
         ConnId = Left(ConnId, InStr(ConnId & ")", ")") - 1)
         sCommand = Left(sCommand, InStr(sCommand & "(", "(") - 1)
 
         ' HeldConnId is not cut at a comma, so HeldConnectionId must be the last parameter. When
         ' it is absent, HeldConnId is empty.
-        Dim HeldConnId As String = Mid(ConnId, InStr(ConnId & "HeldConnectionId=", "HeldConnectionId=", 1) + 17)
+        Dim HeldConnId As String = Mid(ConnId, InStr(ConnId & "HeldConnectionId=", "HeldConnectionId=", CompareMethod.Text) + 17)
         ConnId = Left(ConnId, InStr(ConnId & ",", ",") - 1)    '...get the connection id before the comma
 
         Select Case UCase(sCommand)

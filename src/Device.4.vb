@@ -323,7 +323,7 @@ ErrHandler:
 		DealError(Err.Description & " @ Delete1")
 		Resume Next
 	End Function
-	Private Function DoAction1(	sAction As String,
+	Private Function CloudDoAction(	sAction As String,
 						sContactId As String,
 						xValues As dbPacket) As dbResult
 		''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -366,7 +366,7 @@ ErrHandler:
 		ThisForm2.BringToFront()
 		Return New dbResult("SUCCESS")
 ErrHandler:
-		DealError(Err.Description & " @ DoAction1")
+		DealError(Err.Description & " @ CloudDoAction")
 		Resume Next
 
 	End Function
@@ -449,7 +449,7 @@ ErrHandler:
 		DealError(Err.Description & " @ GetContactData1")
 		Resume Next
 	End Function
-	Private Sub AddContact1(	xPacket As dbPacket,
+	Private Sub FirstAddContact(	xPacket As dbPacket,
 							sType As String)
 		''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 		'' This will create a contact from the type and xPacket.
@@ -513,7 +513,7 @@ ErrHandler:
 
 		Exit Sub
 ErrHandler:
-		DealError(Err.Description & " @ AddContact1")
+		DealError(Err.Description & " @ FirstAddContact")
 		Resume Next
 	End Sub
 End Class

@@ -218,7 +218,7 @@ done:
             m_StdAccess = p2.Value("Country\StdAccess", "")
             m_DialingRule = p2.Value("Area\DialingRule", "")
             m_OverlayCode = p2.Value("Area\OverlayCode", "")
-            m_LocalAreas = p2.Value("Area\OverlayCode", "")
+            m_LocalAreas = p2.Value("Area\LocalAreas", "")
         End If
         If m_Device = "%" Then
         Else

@@ -238,6 +238,19 @@ Body:
         Return UCClient.UCDatabase.StringToPacket(System.Text.Encoding.ASCII.GetString(response))
     End Function
 
+    ''' <summary>
+    ''' Asks the licence service whether the configured user's licence type is one of m_License. No
+    ''' answer is a refusal, and sText stays empty so that Load gives its own text.
+    ''' </summary>
+    Private Function WebLicenseCheck(sMode As String, ByRef sText As String) As Boolean
+        On Error GoTo Cont
+        Dim oInfo As Sellelio.SubscriberInformation
+        oInfo = New Sellelio.ServiceProcess().processRequest(m_Config.Value("User"), DecodeText(m_Config.Value("Password")))
+        Return InStr("," & m_License & ",", "," & oInfo.licenseType & ",", CompareMethod.Text) > 0
+Cont:
+        DealError(Err.Description & "  @  WebLicenseCheck")
+    End Function
+
     Private Function LicenseCheck() As Integer
         On Error GoTo Cont
         GoTo Body

@@ -3,8 +3,6 @@ Imports UCClient
 Partial Public Class Device
     Implements Interfaces.IDevice, Interfaces.IDeviceAll
 
-    Private Property m_Equipment As Interfaces.IEquipment
-
     Function MakeCall(ByVal sNumber As String, Optional ByVal sCustom As String = "") As dbResult Implements Interfaces.IDevice.MakeCall
         ' Resume Next continues at the statement after the one that failed. An error in the
         ' outgoing-identity block therefore still lets the dial command run.

@@ -8,8 +8,6 @@ Imports UCClient.Interfaces
 Partial Public Class Device
   Implements IDevice, IDeviceAll
 
-  Private Property m_Equipment As IEquipment
-
   Public Function ValidateDestination(sDestination As String, bStyleOnly As Boolean) As ValidationResult
     On Error GoTo eh
     ' The handler sits above the body, so this jump skips it; after an error it logs and Resume

@@ -115,18 +115,6 @@ Partial Public Class Device
 
     Private mrSync As New Object
 
-    'Type used for structure returned by LineTranslateAddress
-    <StructLayout(LayoutKind.Sequential)>
-    Structure LINETRANSLATEOUTPUT
-        Public dwTotalSize As Integer
-        Public dwNeededSize As Integer
-        Public dwUsedSize As Integer
-        Public dwDialableStringSize As Integer
-        Public dwDialableStringOffset As Integer
-        Public dwDisplayableStringSize As Integer
-        Public dwDisplayableStringOffset As Integer
-    End Structure
-
     Declare Function lineTranslateAddress Lib "tapi32.dll" (
         ByVal hLineApp As Integer,
         ByVal dwDeviceID As Integer,
@@ -269,7 +257,7 @@ L1:
         End SyncLock
         ' When nothing matches, the result is built from a new dbPacket rather than Nothing, so
         ' this lookup does not report "not found" the same way GetConnection does.
-        GetConnectionFromHostId = New dbPacket
+        GetConnectionFromHostId = New Connection(New dbPacket)
     End Function
 
 

@@ -7,6 +7,8 @@ Module devEquipmentGlobal
   Public gCurrPath As String = My.Application.Info.DirectoryPath & "\"
   Friend gAdUser As New dbPacket
   Friend m_Translate As Translation = Nothing
+  ' The configuration that the Configure dialog edits.
+  Friend ConfigTemp As dbPacket
   Friend Function QT(sText As String,
                      Optional bAccelerator As Boolean = False,
                      Optional sP1 As String = "",
