@@ -248,6 +248,7 @@ Skip:
                                         End If
 
                                         SetEquipConnected(True)
+                                        m_Capabilities = GetProperty("CAPABILITIES")
 
                                         res = m_Equipment.Monitor(m_Config.Value("Device"), "DE")
 

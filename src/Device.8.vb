@@ -615,9 +615,7 @@ failed:
         xPacket = New dbPacket("Packet")
         xPacket.Value("Device") = m_Device
         xPacket.Value("Command") = "SendDTMF"
-        ' This packet carries the client ConnectionId itself, not the HostId used by the call
-        ' commands.
-        xPacket.Value("Connection") = ConnectionId
+        xPacket.Value("Connection") = oConnection.HostId
         xPacket.Value("DTMF") = DTMF
         Return m_Equipment.ConnectionCommand(xPacket)
 failed:

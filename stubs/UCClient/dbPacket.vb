@@ -322,7 +322,7 @@ Namespace UCClient
                 m_Packet = vData
             Else
                 m_ErrorCode = CStr(vData)
-                m_Packet = New dbPacket("Packet")
+                m_Packet = New dbPacket
             End If
         End Sub
 
