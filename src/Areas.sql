@@ -1,8 +1,9 @@
 -- Country and area dialling data, made into Areas.lib (SQLite) beside devEquipment.dll by the build.
 -- Country: Code = country calling code, CountryCode = web domain, InternationalAccess / StdAccess =
--- international and national (trunk) prefixes. Area: Code = country code + area code (Italy keeps its 0);
+-- international and national (trunk) prefixes (none for the US and Russia: their ExternalNo rules add
+-- "1" / "8"). Area: Code = country code + area code (Italy keeps its 0);
 -- DialingRule: 1st character for the home area code, 2nd for overlay codes ("7" 7 digits, "D" 10 digits,
--- else "1" + 10 digits); OverlayCode / LocalAreas: comma lists of area codes.
+-- else "1" + 10 digits); OverlayCode: comma list of area codes; LocalAreas: of number starts dialled locally.
 CREATE TABLE Country (Id INTEGER PRIMARY KEY, Code TEXT NOT NULL, Name TEXT NOT NULL, CountryCode TEXT NOT NULL DEFAULT '',
   LanguageCode TEXT NOT NULL DEFAULT '', InternationalAccess TEXT NOT NULL DEFAULT '', StdAccess TEXT NOT NULL DEFAULT '');
 CREATE TABLE Area (Id INTEGER PRIMARY KEY, Code TEXT NOT NULL, Name TEXT NOT NULL, CountryId INTEGER NOT NULL,
@@ -12,9 +13,9 @@ INSERT INTO Country (Id, Code, Name, CountryCode, LanguageCode, InternationalAcc
   (73, '33', 'France', 'fr', 'fr', '00', '0'),
   (80, '49', 'Germany', 'de', 'de', '00', '0'),
   (106, '39', 'Italy', 'it', 'it', '00', ''),
-  (176, '7', 'Russia', 'ru', 'ru', '810', '8'),
+  (176, '7', 'Russia', 'ru', 'ru', '810', ''),
   (220, '44', 'United Kingdom', 'uk', 'en', '00', '0'),
-  (221, '1', 'United States', 'us', 'en', '011', '1');
+  (221, '1', 'United States', 'us', 'en', '011', '');
 INSERT INTO Area (Id, Code, Name, CountryId, NonGeographic, DialingRule, OverlayCode, Longitude, Latitude) VALUES
   (1, '1212', 'New York', 221, 0, 'DD', '646,332,917', -74.006, 40.7128),
   (2, '1646', 'New York', 221, 0, 'DD', '212,332,917', -74.006, 40.7128),
@@ -42,3 +43,4 @@ INSERT INTO Area (Id, Code, Name, CountryId, NonGeographic, DialingRule, Overlay
   (60, '7495', 'Moscow', 176, 0, '', '', 37.6173, 55.7558),
   (61, '7812', 'Saint Petersburg', 176, 0, '', '', 30.3351, 59.9343),
   (62, '7800', 'Free call', 176, 1, '', '', 0, 0);
+UPDATE Area SET LocalAreas = '907,2065' WHERE Id = 5;

@@ -51,9 +51,10 @@ ErrHandler:
     ''' <summary>
     ''' sTel as dialled or shown, read with the access codes of the home area lLocationId: "+" or the
     ''' international access code come before a country code, the national (std) access code before
-    ''' an area code; up to 8 digits without either are a number in the home area, more are a
-    ''' national number. With bDisplay, DisplayTel (national form at home, "+" form abroad) and
-    ''' DisplayName (the area, and abroad the country) are set too.
+    ''' an area code; up to 8 digits without either are a number in the home area (not in Italy), more
+    ''' are a national number, unless the home country has no std access code (the US, Russia) and
+    ''' they already begin with its code and a known area. With bDisplay, DisplayTel (national form
+    ''' at home, "+" form abroad) and DisplayName (the area, and abroad the country) are set too.
     ''' </summary>
     Public Function GetLocation(ByVal sTel As String, ByVal lLocationId As Long, Optional ByVal bDisplay As Boolean = True) As dbPacket
         On Error GoTo ErrHandler
@@ -69,9 +70,9 @@ ErrHandler:
             sFull = Mid(sFull, Len(sIntl) + 1)
         ElseIf Len(sStd) > 0 And Left(sFull, Len(sStd)) = sStd Then
             sFull = sHome & Mid(sFull, Len(sStd) + 1)
-        ElseIf Len(sStd) > 0 And Len(sFull) <= 8 Then
+        ElseIf Len(sFull) <= 8 And sHome <> "39" Then
             sFull = xHome.Value("Area\Code", sHome) & sFull
-        Else
+        ElseIf Len(sStd) > 0 Or Left(sFull, Len(sHome)) <> sHome Or Not GetLocationFromTel(sFull).HasValue("Area\Id") Then
             sFull = sHome & sFull
         End If
 

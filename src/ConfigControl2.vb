@@ -204,8 +204,8 @@ ErrorHandler:
         linkForgotten.Tag = m_Device.m_Branding2.GetText("ForgotPasswordUrl", "")
         linkForgotten.Visible = Len(linkForgotten.Tag) > 0
 
-        ' With the designer values this is 372 - 115 = 257.
-        linkForgotten.Left = (pnlBasic.Right - linkForgotten.Left)
+        ' Ends the link at the panel's right edge: with the designer values 372 - 254 = 118.
+        linkForgotten.Left = (pnlBasic.Right - linkForgotten.Width)
 
         Dim sEquipment As String = m_Config.Value("Equipment", "")
         If Len(sEquipment) = 0 Then
@@ -384,7 +384,7 @@ ErrorHandler:
                 txtDevice.Enabled = False
                 txtDevice.Text = gAdUser.Value("Settings\Machine.Devices.MainDevice.User")
             End If
-            If gAdUser.HasValue("Password") Then
+            If gAdUser.HasValue("Settings\Machine.Devices.MainDevice.Password") Then
                 txtPassword.Enabled = False
                 txtPassword.Text = "*"
             End If
@@ -664,6 +664,8 @@ ErrorHandler:
                 ' A StdAccess of "1" gives an empty Prefix. Any other value is used as the Prefix
                 ' for area codes.
                 Item.Prefix = IIf(oRdr.Item("StdAccess") & "" = "1", "", oRdr.Item("StdAccess") & "")
+                Item.InternationalAccess = oRdr.Item("InternationalAccess") & ""
+                Item.StdAccess = oRdr.Item("StdAccess") & ""
 
                 locCountry.Items.Add(Item)
 

@@ -192,6 +192,14 @@ errorHandler:
             End If
         End If
 
+        ' This keeps everything up to and including the first "x" (any case); with no "x" the
+        ' whole string stays. For example, "5551234x22" becomes "5551234x", and the marker is
+        ' left for DigitsOnly.
+        sDest = Left(sDest, InStr(sDest & "x", "x", vbTextCompare))
+
+        ' This cuts at the first comma the same way.
+        sDest = Left$(sDest, InStr(sDest & ",", ","))
+
         sDest = DigitsOnly(sDest, True)
 
         ' Numbers no longer than an extension, and star codes, are returned without any dialing
@@ -210,14 +218,6 @@ errorHandler:
             If Left(sDest, 1) = "+" Then
                 sDest = m_InternationalAccess & Mid(sDest, 2)
             End If
-            ' This keeps everything up to and including the first "x" (any case); with no "x" the
-            ' whole string stays. For example, "5551234x22" becomes "5551234x", and the marker is
-            ' left for DigitsOnly.
-            sDest = Left(sDest, InStr(sDest & "x", "x", vbTextCompare))
-
-            ' This cuts at the first comma the same way.
-            sDest = Left$(sDest, InStr(sDest & ",", ","))
-
             sDest = DigitsOnly(sDest)
 
             ' A call to the own country drops the international and country codes and gets the

@@ -265,6 +265,7 @@ ErrHandler:
             Case "HOLD" : Call Hold(ConnId)
             Case "UNHOLD" : Call Unhold(ConnId)
             Case "COMPLETE" : Call TransferComplete(HeldConnId, ConnId)
+            Case "CONFERENCE" : Call ConferenceComplete(HeldConnId, ConnId)
             Case "CANCEL" : Call TransferCancel(HeldConnId, ConnId)
         End Select
         ' Returns PENDING without waiting for the command's outcome. Unknown command names are

@@ -314,10 +314,10 @@ ErrHandler:
 			Return CloudDelete(sType, sEntityId)
 		End If
 
-		' This empties the entry and then rewrites the whole contact file.
-		m_Contacts.Value("Id" & sEntityId) = ""
+		' This removes the entry and then rewrites the whole contact file.
+		m_Contacts.Remove("Id" & sEntityId)
 		My.Computer.FileSystem.WriteAllText(m_ContactFile, m_Contacts.OuterXml, False)
-		PostEvent("CONTACTREMOVE", New dbPacket("Packet", "Id=" & Id))
+		PostEvent("CONTACTREMOVE", New dbPacket("Packet", "Id=" & sEntityId))
 		Return New dbResult("SUCCESS")
 ErrHandler:
 		DealError(Err.Description & " @ Delete1")

@@ -209,10 +209,10 @@ done:
             Areas.AddLocation(CInt(m_LocationId))
 
             m_TrunkAccess = m_Config.Value("TrunkAccess")
-            m_CountryCode = m_Config.Value("LocationCountry")
-            m_AreaCode = m_Config.Value("LocationArea")
             Dim p2 As dbPacket
             p2 = Areas.gLocations.SubPacket("Loc" & (m_LocationId), False)
+            m_CountryCode = m_Config.Value("LocationCountry", p2.Value("Country\Code"))
+            m_AreaCode = m_Config.Value("LocationArea", p2.Value("LocationArea"))
             m_Location = p2.Clone("Location")
             m_InternationalAccess = p2.Value("Country\InternationalAccess", "")
             m_StdAccess = p2.Value("Country\StdAccess", "")

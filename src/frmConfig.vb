@@ -33,7 +33,8 @@ Public Class frmConfig
 
     Private Sub frmConfig_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         On Error GoTo Err_
-        ConfigControl1.SetValues(ConfigTemp)
+        ' A copy: SetValues writes branding values into it, and Cancel returns ConfigTemp untouched.
+        ConfigControl1.SetValues(ConfigTemp.Clone())
         Exit Sub
 Err_:
         DealError(Err.Description & " @ frmConfig_Load")

@@ -206,7 +206,7 @@ Partial Friend Class frmFeatures
                         ' Only after the server accepts it is the new password written to the
                         ' device configuration and announced with a NewPassword event.
                         Dim dbP As dbPacket = m_Device.GetProperty("Configuration")
-                        dbP("Password") = txtNewPassword.Text
+                        dbP("Password") = EncodeText(Trim(txtNewPassword.Text))
 
 
                         Dim oP As New dbPacket

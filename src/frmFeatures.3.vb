@@ -65,9 +65,9 @@ Partial Friend Class frmFeatures
         If UCase(Branding.GetText("PartnerId", "")) = "GAMMA" Then
             lAnywhereAll.Visible = False
             chkAnywhereAll.Visible = False
-            colDiversionInhibit.Visible = False
-            colAnswerConfirm.Visible = False
-            colCallControl.Visible = False
+            Column3.Visible = False
+            Column4.Visible = False
+            Column5.Visible = False
         End If
 
         If Not m_Device.HasLicense("CRM") Then
@@ -111,10 +111,10 @@ Partial Friend Class frmFeatures
             If InStr(m_url, "@eng.lab1") > 0 Then m_url = Replace(m_url, "xsp.", "xsp-l.", , , CompareMethod.Text)
 
 
-            m_cred = New System.Net.NetworkCredential(SIPName, configuration.Value("Password", Nothing).ToString)
+            m_cred = New System.Net.NetworkCredential(SIPName, DecodeText(configuration.Value("Password", Nothing).ToString))
             ' Base64 of "user:password" in UTF-8, the HTTP Basic credential format. If the
             ' password is missing, ToString fails here and both credentials stay unset.
-            m_creds = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(SIPName & ":" & configuration.Value("Password", Nothing).ToString))
+            m_creds = System.Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(SIPName & ":" & DecodeText(configuration.Value("Password", Nothing).ToString)))
         End If
 
         ' The server requests run on a pool thread, so Load returns before any settings arrive.

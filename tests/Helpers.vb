@@ -31,4 +31,68 @@ Public Class TestDevice
         Next
         Return Nothing
     End Function
+
+    ' Whether the condition came true within 10 s.
+    Public Function WaitFor(f As Func(Of Boolean)) As Boolean
+        For i As Integer = 1 To 100
+            If f() Then Return True
+            Threading.Thread.Sleep(100)
+            Application.DoEvents()
+        Next
+        Return False
+    End Function
+
+    ' The connection of that host id once it is in that state (State "" once it is gone), waiting up to 10 s.
+    Public Function WaitState(sHostId As String, sState As String) As Connection
+        Dim c As Connection = Nothing
+        WaitFor(Function()
+                    c = Device.GetConnectionFromHostId(sHostId)
+                    Return c.State = sState
+                End Function)
+        Return c
+    End Function
+End Class
+
+''' <summary>
+''' The stand-in server (Server.exe of the build folder) on a free port, keeping the line it prints for
+''' each request. Dispose stops it.
+''' </summary>
+Public Class TestServer
+    Implements IDisposable
+    Public ReadOnly Url As String
+    Private ReadOnly m_Lines As New List(Of String)
+    Private ReadOnly m_Process As Process
+
+    Public Sub New(sArgs As String)
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim iPort As Integer = CType(l.LocalEndpoint, Net.IPEndPoint).Port
+        l.Stop()
+        Url = "http://127.0.0.1:" & iPort
+        m_Process = Process.Start(New ProcessStartInfo(IO.Path.GetFullPath("Server.exe"), iPort & " " & sArgs) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        AddHandler m_Process.OutputDataReceived, Sub(s, e)
+                                                     SyncLock m_Lines
+                                                         If e.Data IsNot Nothing Then m_Lines.Add(e.Data)
+                                                     End SyncLock
+                                                 End Sub
+        m_Process.BeginOutputReadLine()
+        For i As Integer = 1 To 100
+            SyncLock m_Lines
+                If m_Lines.Count > 0 Then Exit For
+            End SyncLock
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
+
+    ' The lines printed for requests so far, one each ("PUT /path 200"); the first line only says it listens.
+    Public Function Requests() As List(Of String)
+        SyncLock m_Lines
+            Return m_Lines.Skip(1).ToList()
+        End SyncLock
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not m_Process.HasExited Then m_Process.Kill()
+        m_Process.WaitForExit()
+    End Sub
 End Class

@@ -7,6 +7,9 @@ Imports NUnit.Framework.Internal
 ''' equipment and data files, and ends with "N passed, N failed".
 ''' </summary>
 Module Runner
+    ' NUnit takes over Console while tests run, so results go to the stdout the run began with.
+    ReadOnly Out As IO.TextWriter = Console.Out
+
     Function Main() As Integer
         Dim runner As New NUnitTestAssemblyRunner(New DefaultTestAssemblyBuilder())
         runner.Load(GetType(Runner).Assembly, New Dictionary(Of String, Object))
@@ -22,7 +25,7 @@ Module Runner
         End Sub
 
         Public Sub TestFinished(result As ITestResult) Implements ITestListener.TestFinished
-            If Not result.HasChildren Then Console.WriteLine($"{result.ResultState.Status}: {result.FullName} {result.Message}")
+            If Not result.HasChildren Then Out.WriteLine($"{result.ResultState.Status}: {result.FullName} {result.Message}")
         End Sub
 
         Public Sub TestOutput(output As TestOutput) Implements ITestListener.TestOutput

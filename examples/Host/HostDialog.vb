@@ -22,6 +22,8 @@ Public Class HostDialog
         btnOK.SetBounds(ClientSize.Width - 84, oControl.Bottom + 10, 76, 26)
         Controls.AddRange(New Control() {oControl, cmbmode, btnOK})
         AcceptButton = btnOK
+        ' The controls BeginInvoke their area reload from SetValues: that needs a window handle.
+        Dim h As IntPtr = Handle
         CObj(oControl).SetValues(oDevice.GetProperty("CONFIGURATION").Clone())
     End Sub
 

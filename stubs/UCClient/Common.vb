@@ -110,9 +110,10 @@ Namespace UCClient
         End Sub
     End Module
 
-    ' Without a dictionary the text stays as it is; <1> and <2> are filled in.
+    ' Without a dictionary the text stays as it is, less a "Location:" or "TimeZone:" context; <1> and <2> are filled in.
     Public Class Translation
         Public Function Translate(sText As String, Optional bAccelerator As Boolean = False, Optional sP1 As String = "", Optional sP2 As String = "") As String
+            If sText Like "Location:*" Or sText Like "TimeZone:*" Then sText = Mid(sText, 10)
             Return Replace(Replace(sText, "<1>", sP1), "<2>", sP2)
         End Function
 
