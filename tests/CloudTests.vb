@@ -8,8 +8,7 @@ Public Class CloudTests
     Private Sub Ready(sKey As String)
         If s Is Nothing Then s = New TestServer("alice secret KEY1")
         t = New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device>", "<Text Key=""CloudContacts"">" & sKey & "</Text><Text Key=""CloudContactsUrl"">" & s.Url & "/cloudcontacts/api/v1/</Text>")
-        t.Device.Load()
-        Assert.IsNotNull(t.LastEvent("READY"))
+        t.LoadReady()
     End Sub
 
     <TearDown>
@@ -28,13 +27,6 @@ Public Class CloudTests
         Return t.Device.Save("Contact", sId, x)
     End Function
 
-    ' The names the search finds, or its error code.
-    Private Function Found(sFilter As String) As String
-        Dim r As dbResult = t.Device.Search("Contact", UCDatabase.StringToPacket("<Filter>" & sFilter & "</Filter>"))
-        If Not r.Success Then Return r.ErrorCode
-        Return String.Join(";", r.Entities.ConvertAll(Function(x) CStr(x.Value("Contact"))))
-    End Function
-
     ' J13 on the cloud: two contacts saved to the server (CONTACTUPDATE), each found by word and by number,
     ' one changed and read back; the other deleted (CONTACTREMOVE names it) is found no more.
     <Test>
@@ -43,16 +35,16 @@ Public Class CloudTests
         Dim sAnn As String = Save("", "Ann Smith", "0123 456789").Value("Id")
         Assert.AreEqual(sAnn, t.LastEvent("CONTACTUPDATE").Value("Id"))
         Dim sBob As String = Save("", "Bob Jones", "555-1234").Value("Id")
-        Assert.AreEqual("Ann Smith", Found("<Who>smith</Who>"))
-        Assert.AreEqual("Ann Smith", Found("<Telephone>0123456789</Telephone>"))
-        Assert.AreEqual("Bob Jones", Found("<Who>JONES</Who>"))
-        Assert.AreEqual("Bob Jones", Found("<Telephone>5551234</Telephone>"))
+        Assert.AreEqual("Ann Smith", t.Found("<Who>smith</Who>"))
+        Assert.AreEqual("Ann Smith", t.Found("<Telephone>0123456789</Telephone>"))
+        Assert.AreEqual("Bob Jones", t.Found("<Who>JONES</Who>"))
+        Assert.AreEqual("Bob Jones", t.Found("<Telephone>5551234</Telephone>"))
         Assert.IsTrue(Save(sBob, "Bob Brown", "555-1234").Success)
         Assert.AreEqual("Bob Brown", t.Device.GetContactData("Contact", sBob).Value("Contact"))
         Assert.IsTrue(t.Device.Delete("Contact", sAnn).Success)
         Assert.AreEqual(sAnn, t.LastEvent("CONTACTREMOVE").Value("Id"))
-        Assert.AreEqual("NODATA", Found("<Who>smith</Who>"))
-        Assert.AreEqual("Bob Brown", Found(""))
+        Assert.AreEqual("NODATA", t.Found("<Who>smith</Who>"))
+        Assert.AreEqual("Bob Brown", t.Found(""))
     End Sub
 
     ' A key the server does not hold, and then a stopped server: every contact job answers a FAILURE and
@@ -86,7 +78,7 @@ Public Class CloudTests
         Ctl(f, "txtName").Text = "Ann Smith"
         CType(Ctl(f, "btnSave"), Button).PerformClick()
         Assert.IsTrue(f.IsDisposed)
-        Assert.AreEqual("Ann Smith", Found("<Telephone>01134960000</Telephone>"))
+        Assert.AreEqual("Ann Smith", t.Found("<Telephone>01134960000</Telephone>"))
 
         t.Device.DoAction("SHOWCONTACT", t.LastEvent("CONTACTUPDATE").Value("Id"))
         f = Screen()
@@ -103,7 +95,7 @@ Public Class CloudTests
         tm.Start()
         CType(Ctl(f, "btnDelete"), Button).PerformClick()
         Assert.IsTrue(f.IsDisposed)
-        Assert.AreEqual("NODATA", Found(""))
+        Assert.AreEqual("NODATA", t.Found(""))
     End Sub
 
     Private Function Screen() As Form

@@ -9,8 +9,7 @@ Public Class ContactTests
     ' A device on extension 201 loaded to READY.
     Private Sub Ready(Optional sBranding As String = "")
         t = New TestDevice(Config, sBranding)
-        t.Device.Load()
-        Assert.IsNotNull(t.LastEvent("READY"))
+        t.LoadReady()
     End Sub
 
     <SetUp>
@@ -44,13 +43,6 @@ Public Class ContactTests
         Return r.Value("Id")
     End Function
 
-    ' The names the search finds, or its error code.
-    Private Function Found(sFilter As String) As String
-        Dim r As dbResult = t.Device.Search("Contact", UCDatabase.StringToPacket("<Filter>" & sFilter & "</Filter>"))
-        If Not r.Success Then Return r.ErrorCode
-        Return String.Join(";", r.Entities.ConvertAll(Function(x) CStr(x.Value("Contact"))))
-    End Function
-
     ' J13: two contacts saved; a word and a number search each find the right one; GetContactData reads
     ' it; Delete removes it (CONTACTREMOVE names it) and no search finds it any more.
     <Test>
@@ -58,13 +50,13 @@ Public Class ContactTests
         Ready()
         Dim sAnn As String = Save("Ann Smith", "Acme", "0123 456789", "Leeds")
         Save("Bob Jones", "Widgets", "555-1234")
-        Assert.AreEqual("Ann Smith", Found("<Who>smith</Who>"))
-        Assert.AreEqual("Bob Jones", Found("<Telephone>5551234</Telephone>"))
+        Assert.AreEqual("Ann Smith", t.Found("<Who>smith</Who>"))
+        Assert.AreEqual("Bob Jones", t.Found("<Telephone>5551234</Telephone>"))
         Assert.AreEqual("Ann Smith", t.Device.GetContactData("Contact", sAnn).Value("Contact"))
         Assert.IsTrue(t.Device.Delete("Contact", sAnn).Success)
         Assert.AreEqual(sAnn, t.LastEvent("CONTACTREMOVE").Value("Id"))
-        Assert.AreEqual("NODATA", Found("<Who>smith</Who>"))
-        Assert.AreEqual("Bob Jones", Found(""))
+        Assert.AreEqual("NODATA", t.Found("<Who>smith</Who>"))
+        Assert.AreEqual("Bob Jones", t.Found(""))
         Assert.AreEqual("NODATA", t.Device.GetContactData("Contact", sAnn).ErrorCode)
     End Sub
 
@@ -74,11 +66,11 @@ Public Class ContactTests
         Ready()
         Save("Ann Smith", "Acme", "0123 456789", "Leeds")
         Save("Ann Brown", "Widgets", "0207 111222", "London")
-        Assert.AreEqual("Ann Smith", Found("<Telephone>0123456789</Telephone>"))
-        Assert.AreEqual("NODATA", Found("<Telephone>456789</Telephone>"))
-        Assert.AreEqual("Ann Brown;Ann Smith", Found("<Who>ANN</Who>"))
-        Assert.AreEqual("Ann Smith", Found("<Who>ann</Who><Where>leeds</Where>"))
-        Assert.AreEqual("NODATA", Found("<Who>Smith</Who><What>Widgets</What>"))
+        Assert.AreEqual("Ann Smith", t.Found("<Telephone>0123456789</Telephone>"))
+        Assert.AreEqual("NODATA", t.Found("<Telephone>456789</Telephone>"))
+        Assert.AreEqual("Ann Brown;Ann Smith", t.Found("<Who>ANN</Who>"))
+        Assert.AreEqual("Ann Smith", t.Found("<Who>ann</Who><Where>leeds</Where>"))
+        Assert.AreEqual("NODATA", t.Found("<Who>Smith</Who><What>Widgets</What>"))
     End Sub
 
     ' Save takes only contacts: another type answers WRONGTYPE and writes nothing.
@@ -87,7 +79,7 @@ Public Class ContactTests
         Ready()
         Dim r As dbResult = t.Device.Save("Company", "", New dbPacket("Values", "Contact=Acme"))
         Assert.AreEqual("WRONGTYPE", r.ErrorCode)
-        Assert.AreEqual("NODATA", Found(""))
+        Assert.AreEqual("NODATA", t.Found(""))
     End Sub
 
     ' Runs the steps in turn on a timer (so also inside a modal dialog); each is retried until it is done.
@@ -201,7 +193,7 @@ Public Class ContactTests
     Public Sub MigrateContacts()
         LocalBook()
         LoadAnswering(Press("btnYes"), Press("btnClose", "lResult"))
-        Assert.AreEqual("Ann Smith, Acme;Bob Jones", Found(""))
+        Assert.AreEqual("Ann Smith, Acme;Bob Jones", t.Found(""))
         Assert.AreEqual(0, UCDatabase.StringToPacket(IO.File.ReadAllText(sFile)).Count)
         Assert.AreEqual("1", Migration())
     End Sub
@@ -219,7 +211,7 @@ Public Class ContactTests
         t.Device.Unload()
         LoadAnswering(Press("btnLater"))
         Assert.AreEqual("-1", Migration())
-        Assert.AreEqual("NODATA", Found(""))
+        Assert.AreEqual("NODATA", t.Found(""))
         Assert.AreEqual(2, UCDatabase.StringToPacket(IO.File.ReadAllText(sFile)).Count)
     End Sub
 End Class

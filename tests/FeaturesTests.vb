@@ -10,8 +10,7 @@ Public Class FeaturesTests
     Private Sub Ready(sBranding As String, Optional sConfig As String = "")
         s = New TestServer("alice secret")
         t = New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device><User>alice</User><Password>" & EncodeText("secret") & "</Password><Xsi>" & s.Url & "</Xsi>" & sConfig, sBranding)
-        t.Device.Load()
-        Assert.IsNotNull(t.LastEvent("READY"))
+        t.LoadReady()
     End Sub
 
     <TearDown>

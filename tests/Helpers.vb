@@ -19,17 +19,34 @@ Public Class TestDevice
                                        End Sub
     End Sub
 
+    ' Loads the device and waits for READY.
+    Public Sub LoadReady()
+        Device.Load()
+        Assert.IsNotNull(LastEvent("READY"))
+    End Sub
+
     ' The last event of that name, waiting up to 10 s for one; Nothing if none came.
     Public Function LastEvent(sEvent As String) As dbPacket
-        For i As Integer = 1 To 100
-            SyncLock Events
-                Dim p As dbPacket = Events.FindLast(Function(x) x.Value("Event") = sEvent)
-                If p IsNot Nothing Then Return p
-            End SyncLock
-            Threading.Thread.Sleep(100)
-            Application.DoEvents()
-        Next
-        Return Nothing
+        Return WaitEvent(Function(x) x.Value("Event") = sEvent)
+    End Function
+
+    ' The last event that f accepts, waiting up to 10 s for one; Nothing if none came.
+    Public Function WaitEvent(f As Predicate(Of dbPacket)) As dbPacket
+        Dim p As dbPacket = Nothing
+        WaitFor(Function()
+                    SyncLock Events
+                        p = Events.FindLast(f)
+                    End SyncLock
+                    Return p IsNot Nothing
+                End Function)
+        Return p
+    End Function
+
+    ' The names a contact search finds, or its error code.
+    Public Function Found(sFilter As String) As String
+        Dim r As dbResult = Device.Search("Contact", UCDatabase.StringToPacket("<Filter>" & sFilter & "</Filter>"))
+        If Not r.Success Then Return r.ErrorCode
+        Return String.Join(";", r.Entities.ConvertAll(Function(x) CStr(x.Value("Contact"))))
     End Function
 
     ' Whether the condition came true within 10 s.

@@ -25,7 +25,7 @@ Public Class LicenceTests
             My.Computer.Registry.SetValue(sTrialKey, "", "g" & LCase(Right("0000" & Hex(DateDiff(DateInterval.Day, #1/1/1970#, Today) - 31), 5)))
             Dim t As New TestDevice(sConfig, sName)
             t.Device.Load()
-            Assert.IsNotNull(WaitFor(t, Function(p) p.Value("Text") = "The trial has expired. Please obtain a license for continued use."))
+            Assert.IsNotNull(t.WaitEvent(Function(p) p.Value("Text") = "The trial has expired. Please obtain a license for continued use."))
             Assert.IsTrue(t.Events.Exists(Function(p) p.Value("State") = "NOLICENSE"))
             Assert.IsNull(t.Events.Find(Function(p) p.Value("Event") = "READY"))
             Dim i As Integer = 0
@@ -149,19 +149,6 @@ Public Class LicenceTests
         r = t.Device.GetProperty("SOFTPHONELICENSE")
         Assert.AreEqual("The 'Softphone' license is required for this feature.", r.ErrorText)
     End Sub
-
-    ' The first event matching, waiting up to 10 s.
-    Private Function WaitFor(t As TestDevice, f As Predicate(Of dbPacket)) As dbPacket
-        For i As Integer = 1 To 100
-            SyncLock t.Events
-                Dim p As dbPacket = t.Events.Find(f)
-                If p IsNot Nothing Then Return p
-            End SyncLock
-            Threading.Thread.Sleep(100)
-            Application.DoEvents()
-        Next
-        Return Nothing
-    End Function
 
     ' Answers the next message boxes (Mono's MessageBoxForm), one button each, keeping "title: text".
     Private Sub Answer(ParamArray sButtons() As String)

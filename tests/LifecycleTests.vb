@@ -4,15 +4,11 @@ Public Class LifecycleTests
     <Test>
     Public Sub LoadReachesReadyAndUnloadDisconnects()
         Dim t As New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device>", "")
-        Assert.AreEqual("FAILURE", Result(t.Device.MakeCall("202")))
+        Assert.AreEqual("NOSESSION", t.Device.MakeCall("202").ErrorCode)
         Assert.IsTrue(t.Device.Load().Pending)
         Assert.IsNotNull(t.LastEvent("READY"))
         Assert.AreEqual("ONHOOK", t.Device.GetProperty("DATA").Value("State"))
         Assert.IsTrue(t.Device.Unload().Success)
         Assert.AreEqual("NOENTITY", t.Device.Hangup("x").ErrorCode)
     End Sub
-
-    Private Function Result(r As dbResult) As String
-        Return If(r.Success, "SUCCESS", If(r.Pending, "PENDING", "FAILURE"))
-    End Function
 End Class

@@ -9,8 +9,7 @@ Public Class LocationTests
     Private Function Loaded(sAreaId As String, Optional sConfig As String = "") As devEquipment.Device
         Unload()
         t = New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device><LocationAreaId>" & sAreaId & "</LocationAreaId>" & sConfig, "")
-        t.Device.Load()
-        Assert.IsNotNull(t.LastEvent("READY"))
+        t.LoadReady()
         Return t.Device
     End Function
 

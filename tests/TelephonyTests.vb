@@ -7,8 +7,7 @@ Public Class TelephonyTests
     ' A device on extension 201 loaded to READY.
     Private Sub Ready(Optional sBranding As String = "", Optional sConfig As String = "")
         t = New TestDevice(Config & sConfig, sBranding)
-        t.Device.Load()
-        Assert.IsNotNull(t.LastEvent("READY"))
+        t.LoadReady()
     End Sub
 
     <TearDown>
