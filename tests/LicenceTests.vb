@@ -44,6 +44,25 @@ Public Class LicenceTests
         End Try
     End Sub
 
+    ' J2 at READY with a serial: ConfigControl2 stores the branding's serial (Licensing SERVICECHECK), so
+    ' ServiceCheck runs, gets no answer, NOLICENSE is posted and READY never comes. The serial goes after.
+    <Test>
+    Public Sub StoredSerialWithNoServiceAnswerKeepsReadyAway()
+        Dim t As New TestDevice(sConfig, sName & "<Text Key=""Licensing"">SERVICECHECK</Text><Text Key=""Serial"">ABCD1234</Text>")
+        Try
+            Using f As New Host.HostDialog(t.Device.GetProperty("CONFIGURATIONCONTROL"), t.Device)
+                CObj(f.Control).GetValues()
+            End Using
+            Assert.AreEqual("ABCD1234", My.Computer.Registry.GetValue(t.Device.RegistryKey(), "Serial", ""))
+            t.Device.Load()
+            Assert.IsNotNull(t.WaitEvent(Function(p) p.Value("State") = "NOLICENSE"))
+            Assert.IsNull(t.Events.Find(Function(p) p.Value("Event") = "READY"))
+            t.Device.Unload()
+        Finally
+            My.Computer.Registry.SetValue(t.Device.RegistryKey(), "Serial", "")
+        End Try
+    End Sub
+
     ' J2 in Load: the driver is created before the licence gate, so a missing one stops Load first. A driver
     ' made by an earlier Load is reused, so reconfiguring to another equipment before READY (held here in the
     ' branding the CONNECTED update reads) reaches the gate: WebLicenseCheck gets no answer and Load refuses
