@@ -102,10 +102,6 @@ Public Class CloudTests
         Return Application.OpenForms.OfType(Of devEquipment.frmCloudContact).Single()
     End Function
 
-    Private Function Ctl(f As Form, sName As String) As Control
-        Return f.Controls.Find(sName, True)(0)
-    End Function
-
     Private Function Result(r As dbResult) As String
         Return If(r.Success, "SUCCESS", If(r.Pending, "PENDING", "FAILURE"))
     End Function

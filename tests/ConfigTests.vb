@@ -36,17 +36,17 @@ Public Class ConfigTests
             Dim c As Control = f.Control
             Assert.IsInstanceOf(Of devEquipment.ConfigControl)(c)
             Assert.AreEqual("CTI protocol|HTTP(S) protocol|REST API", Items(c, "cmbMethod"))
-            Assert.IsTrue(t.WaitFor(Function() Find(c, "locArea").Text = "0121 - Birmingham"))
+            Assert.IsTrue(t.WaitFor(Function() Ctl(c, "locArea").Text = "0121 - Birmingham"))
             Assert.AreEqual("HTTP(S) protocol|xsp.example.net|alice@example.net|secret|Enterprise|44 - United Kingdom", Texts(c, "cmbMethod", "txtServer", "txtDevice", "txtPassword", "cmbDirectoryMode", "locCountry"))
-            Find(c, "txtServer").Text = "xsp2.example.net"
-            Find(c, "txtDevice").Text = "bob@example.net"
-            Find(c, "txtPassword").Text = "pw2"
-            SetComboId(Find(c, "cmbDirectoryMode"), "Auto")
-            Find(c, "chkSoftphone").Checked = True
+            Ctl(c, "txtServer").Text = "xsp2.example.net"
+            Ctl(c, "txtDevice").Text = "bob@example.net"
+            Ctl(c, "txtPassword").Text = "pw2"
+            SetComboId(Ctl(c, "cmbDirectoryMode"), "Auto")
+            Ctl(c, "chkSoftphone").Checked = True
             Assert.IsTrue(f.AudioShown)
-            SetComboId(Find(c, "locCountry"), 73)
-            Assert.IsTrue(t.WaitFor(Function() Find(c, "locArea").Items.Count = 2))
-            SetComboId(Find(c, "locArea"), 41)
+            SetComboId(Ctl(c, "locCountry"), 73)
+            Assert.IsTrue(t.WaitFor(Function() Ctl(c, "locArea").Items.Count = 2))
+            SetComboId(Ctl(c, "locArea"), 41)
             f.cmbmode.Items.Add(New dbPacket("Mode", "Id=CRM"))
             f.cmbmode.SelectedIndex = f.cmbmode.Items.Count - 1
             Assert.AreEqual("xsp2.example.net|bob@example.net||" & EncodeText("pw2") & "|EQUBROADSOFT3|EQUBROADSOFT3|73|33|00|0|41|04|04|Auto|CRM|1|devSip.Device",
@@ -62,7 +62,7 @@ Public Class ConfigTests
         Using f As Host.HostDialog = Open(t, "CONFIGURATION1")
             Dim c As Control = f.Control
             Assert.AreEqual("CTI protocol|CTI-TLS protocol|HTTP(S) protocol|EQUOTHER", Items(c, "cmbMethod"))
-            Assert.AreEqual("EQUOTHER|ews.example.net|False|False", Texts(c, "cmbMethod", "txtServer") & "|" & Find(c, "txtServer").Enabled & "|" & Find(c, "pnlLocation").Visible)
+            Assert.AreEqual("EQUOTHER|ews.example.net|False|False", Texts(c, "cmbMethod", "txtServer") & "|" & Ctl(c, "txtServer").Enabled & "|" & Ctl(c, "pnlLocation").Visible)
             Assert.AreEqual("EQUOTHER|ews.example.net|300", Values(CObj(c).GetValues(), "Method", "IP", "Device"))
         End Using
     End Sub
@@ -78,11 +78,11 @@ Public Class ConfigTests
             Assert.AreEqual("Main|Backup", Items(c, "cmbServer"))
             Assert.AreEqual("49 - Germany|44 - United Kingdom", Items(c, "locCountry"))
             Assert.AreEqual("Backup|bob@acme.example|44 - United Kingdom", Texts(c, "cmbServer", "txtDevice", "locCountry"))
-            Dim l As Control = Find(c, "linkForgotten")
+            Dim l As Control = Ctl(c, "linkForgotten")
             Assert.AreEqual("True|http://127.0.0.1:9/forgot|True", l.Visible & "|" & l.Tag & "|" & (l.Left >= 0 And l.Right <= l.Parent.ClientSize.Width))
-            Assert.IsTrue(t.WaitFor(Function() Find(c, "locArea").Text = "0121 - Birmingham"))
+            Assert.IsTrue(t.WaitFor(Function() Ctl(c, "locArea").Text = "0121 - Birmingham"))
             Assert.AreEqual("ews.acme.example|xsi2.example.net|8443|bob@acme.example|0|220|00|0|21", Values(CObj(c).GetValues(), "Ip", "Xsi", "XsiPort", "User", "Lab", "LocationCountryId", "InternationalAccess", "StdAccess", "LocationAreaId"))
-            Find(c, "txtDevice").Text = "LAB:bob@acme.example"
+            Ctl(c, "txtDevice").Text = "LAB:bob@acme.example"
             Assert.AreEqual("ews.lab.example|xsi.lab.example|bob@acme.example|1", Values(CObj(c).GetValues(), "Ip", "Xsi", "User", "Lab"))
         End Using
     End Sub
@@ -96,7 +96,7 @@ Public Class ConfigTests
         Try
             Using f As Host.HostDialog = Open(t, "CONFIGURATIONCONTROL")
                 Dim c As Control = f.Control
-                Assert.AreEqual("ad.user|*|False|False", Texts(c, "txtDevice", "txtPassword") & "|" & Find(c, "txtDevice").Enabled & "|" & Find(c, "txtPassword").Enabled)
+                Assert.AreEqual("ad.user|*|False|False", Texts(c, "txtDevice", "txtPassword") & "|" & Ctl(c, "txtDevice").Enabled & "|" & Ctl(c, "txtPassword").Enabled)
             End Using
         Finally
             t.Device.SetProperty("ADUSER", New dbPacket)
@@ -111,9 +111,9 @@ Public Class ConfigTests
         Dim p As dbPacket
         Using f As Host.HostDialog = Open(t, "CONFIGURATION3")
             Dim c As Control = f.Control
-            Assert.IsTrue(t.WaitFor(Function() Find(c, "locArea").Text = "04 - Marseille"))
+            Assert.IsTrue(t.WaitFor(Function() Ctl(c, "locArea").Text = "04 - Marseille"))
             Assert.AreEqual("202|33 - France", Texts(c, "txtDevice", "locCountry"))
-            Find(c, "txtDevice").Text = "203"
+            Ctl(c, "txtDevice").Text = "203"
             p = CObj(c).GetValues()
         End Using
         Assert.AreEqual("equDemo|203|73|33|41|04", Values(p, "Equipment", "Device", "LocationCountryId", "LocationCountry", "LocationAreaId", "LocationArea"))
@@ -134,14 +134,14 @@ Public Class ConfigTests
         Dim sShown As String = ""
         Answer(Sub(f)
                    sShown = Texts(f, "txtServer", "txtDevice", "locArea")
-                   Find(f, "txtServer").Text = "xsp2.example.net"
+                   Ctl(f, "txtServer").Text = "xsp2.example.net"
                    f.AcceptButton.PerformClick()
                End Sub)
         Dim r As dbResult = t.Device.Configure(cfg)
         Assert.AreEqual("xsp.example.net|alice|0121 - Birmingham", sShown)
         Assert.AreEqual("xsp2.example.net|alice|21|0121|8443", Values(r.Packet, "IP", "User", "LocationAreaId", "LocationArea", "XsiPort"))
         Answer(Sub(f)
-                   Find(f, "txtServer").Text = "other.example.net"
+                   Ctl(f, "txtServer").Text = "other.example.net"
                    f.CancelButton.PerformClick()
                End Sub)
         Assert.AreEqual(sBefore, t.Device.Configure(cfg).Packet.OuterXml)
@@ -160,23 +160,20 @@ Public Class ConfigTests
         Dim tm As New Windows.Forms.Timer With {.Interval = 200}
         AddHandler tm.Tick, Sub()
                                 Dim f As Form = Application.OpenForms.OfType(Of devEquipment.frmConfig)().FirstOrDefault()
-                                If f Is Nothing OrElse Find(f, "locArea").SelectedIndex = -1 Then Exit Sub
+                                If f Is Nothing OrElse Ctl(f, "locArea").SelectedIndex = -1 Then Exit Sub
                                 tm.Stop()
                                 a(f)
                             End Sub
         tm.Start()
     End Sub
 
-    Private Function Find(c As Control, sName As String) As Object
-        Return c.Controls.Find(sName, True)(0)
-    End Function
 
     Private Function Items(c As Control, sName As String) As String
-        Return String.Join("|", CType(Find(c, sName), ComboBox).Items.Cast(Of Object))
+        Return String.Join("|", CType(Ctl(c, sName), ComboBox).Items.Cast(Of Object))
     End Function
 
     Private Function Texts(c As Control, ParamArray sNames() As String) As String
-        Return String.Join("|", sNames.Select(Function(s) CStr(Find(c, s).Text)))
+        Return String.Join("|", sNames.Select(Function(s) CStr(Ctl(c, s).Text)))
     End Function
 
     Private Function Values(p As dbPacket, ParamArray sKeys() As String) As String

@@ -124,10 +124,6 @@ Public Class ContactTests
         Return Application.OpenForms.OfType(Of devEquipment.frmContact).Single()
     End Function
 
-    Private Function Ctl(f As Form, sName As String) As Control
-        Return f.Controls.Find(sName, True)(0)
-    End Function
-
     ' J14: SHOWCONTACT shows a saved contact; Dial calls its number, and while that call is up sets up a
     ' transfer to it; an edit is saved; Delete, once confirmed, removes it. CREATECONTACT prefills the number.
     <Test>

@@ -34,10 +34,6 @@ Public Class FeaturesTests
         Return f
     End Function
 
-    Private Function Ctl(f As Form, sName As String) As Object
-        Return f.Controls.Find(sName, True)(0)
-    End Function
-
     ' The requests the server answered after the first n, with the status each got.
     Private Function Since(n As Integer) As String
         Return String.Join(";", s.Requests().Skip(n).Select(Function(x) x.Substring(x.LastIndexOf("/") + 1)))

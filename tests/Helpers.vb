@@ -113,3 +113,10 @@ Public Class TestServer
         m_Process.WaitForExit()
     End Sub
 End Class
+
+Public Module TestControls
+    ' The control of that name inside c.
+    Public Function Ctl(c As Control, sName As String) As Object
+        Return c.Controls.Find(sName, True)(0)
+    End Function
+End Module

@@ -113,9 +113,9 @@ Public Class LicenceTests
         Dim t As New TestDevice(sConfig, sName)
         Dim f As New Host.HostDialog(New devEquipment.ConfigControl, t.Device)
         f.Show()
-        Dim lic As TextBox = f.Control.Controls.Find("licSerial", True)(0)
-        Dim pic As Label = f.Control.Controls.Find("picSerialValid", True)(0)
-        Dim btn As Button = f.Control.Controls.Find("licSetRelease", True)(0)
+        Dim lic As TextBox = Ctl(f.Control, "licSerial")
+        Dim pic As Label = Ctl(f.Control, "picSerialValid")
+        Dim btn As Button = Ctl(f.Control, "licSetRelease")
         Assert.AreEqual("&Set", btn.Text)
         Assert.IsTrue(lic.Enabled)
         lic.Text = "1111111"
