@@ -134,10 +134,9 @@ Public Class ContactTests
         Dim f As Form = Screen()
         Assert.AreEqual("Ann Smith", Ctl(f, "txtName").Text)
         CType(Ctl(f, "btnDial1"), Button).PerformClick()
-        Assert.IsTrue(t.WaitFor(Function() t.Device.GetConnectionId("CONNECTED") <> ""))
-        Assert.AreEqual("0123456789", t.Device.GetConnection(t.Device.GetConnectionId("CONNECTED")).Value("CalledTel"))
+        Assert.AreEqual("0123456789", t.WaitEvent(Function(x) x.Value("State") = "CONNECTED").Value("CalledTel"))
         CType(Ctl(f, "btnDial1"), Button).PerformClick()
-        Assert.IsTrue(t.WaitFor(Function() t.Device.GetConnectionId("HELDXFER") <> ""))
+        Assert.IsNotNull(t.WaitEvent(Function(x) x.Value("State") = "HELDXFER"))
         Ctl(f, "txtName").Text = "Ann Jones"
         CType(Ctl(f, "btnSave"), Button).PerformClick()
         Assert.IsTrue(f.IsDisposed)

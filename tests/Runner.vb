@@ -25,7 +25,7 @@ Module Runner
         End Sub
 
         Public Sub TestFinished(result As ITestResult) Implements ITestListener.TestFinished
-            If Not result.HasChildren Then Out.WriteLine($"{result.ResultState.Status}: {result.FullName} {result.Message}")
+            If Not result.HasChildren Then Out.WriteLine($"{result.ResultState.Status}: {result.FullName} {result.Message} {result.StackTrace}")
         End Sub
 
         Public Sub TestOutput(output As TestOutput) Implements ITestListener.TestOutput
