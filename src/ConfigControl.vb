@@ -29,7 +29,7 @@ Public Class ConfigControl
             picSerialValid.Image = Nothing
         End If
 
-        If licSetRelease.Tag <> "RELEASE" Then
+        If licSetRelease.Tag = "REGISTER" Then
             licSerial.Enabled = True
             licSetRelease.Enabled = Len(licSerial.Text) > 0
         Else

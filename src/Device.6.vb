@@ -340,6 +340,7 @@ Body:
         End If
         m_DirTimer = Nothing
         m_Equipment = Nothing
+        m_Ready = False
 
         Thread.Sleep(1500)
 

@@ -106,8 +106,9 @@ Public Class LicenceTests
         End Function
     End Class
 
-    ' J3: the licence panel in the host's dialog: checksum mark, Register refused, Release confirmed and
-    ' refused, the parent's cmbmode filled from the licence names.
+    ' J3: the licence panel in the host's dialog: checksum mark, Register refused, the parent's cmbmode
+    ' filled from the licence names; with a serial stored (as ConfigControl2 stores the branding's),
+    ' Release confirmed and refused.
     <Test>
     Public Sub PanelRegistersAndReleasesThroughTheService()
         Dim t As New TestDevice(sConfig, sName)
@@ -128,22 +129,31 @@ Public Class LicenceTests
         Assert.AreEqual({"Error: Error: NameResolutionFailure"}, m_Boxes)
         Assert.AreEqual("", My.Computer.Registry.GetValue(t.Device.RegistryKey(), "Serial", ""))
         Assert.AreEqual("REGISTER", btn.Tag)
-
-        ' What SetValues sets for a stored 8-character serial (none can be stored here: Register clears it).
-        btn.Tag = "RELEASE"
-        m_Boxes.Clear()
-        Answer("Cancel")
-        btn.PerformClick()
-        Assert.AreEqual(1, m_Boxes.Count)
-        Answer("OK", "OK")
-        btn.PerformClick()
-        StringAssert.StartsWith("Registration: Are you sure", m_Boxes(1))
-        Assert.AreEqual("Error: Error: NameResolutionFailure", m_Boxes(2))
-
         Assert.AreEqual(1, f.cmbmode.Items.Count)
         Assert.AreEqual("NONE", CType(f.cmbmode.SelectedItem, dbPacket).Value("Id"))
         Assert.IsFalse(f.cmbmode.Enabled)
         f.Close()
+
+        Try
+            Dim t2 As New TestDevice(sConfig, sName & "<Text Key=""Licensing"">SERVICECHECK</Text><Text Key=""Serial"">ABCD123Z</Text>")
+            CObj(New Host.HostDialog(t2.Device.GetProperty("CONFIGURATIONCONTROL"), t2.Device).Control).GetValues()
+            f = New Host.HostDialog(New devEquipment.ConfigControl, t.Device)
+            f.Show()
+            btn = Ctl(f.Control, "licSetRelease")
+            Assert.IsFalse(CType(Ctl(f.Control, "licSerial"), TextBox).Enabled)
+            Assert.IsTrue(btn.Enabled)
+            m_Boxes.Clear()
+            Answer("Cancel")
+            btn.PerformClick()
+            Assert.AreEqual(1, m_Boxes.Count)
+            Answer("OK", "OK")
+            btn.PerformClick()
+            StringAssert.StartsWith("Registration: Are you sure", m_Boxes(1))
+            Assert.AreEqual("Error: Error: NameResolutionFailure", m_Boxes(2))
+            f.Close()
+        Finally
+            My.Computer.Registry.SetValue(t.Device.RegistryKey(), "Serial", "")
+        End Try
     End Sub
 
     ' J4: LICENSE answers the stored mode (Load resets it; WebValidate offline stores none); SOFTPHONELICENSE

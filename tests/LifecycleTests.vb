@@ -1,6 +1,7 @@
 <TestFixture>
 Public Class LifecycleTests
-    ' J1: Load connects through the equipment and READY follows; Unload disconnects.
+    ' J1: Load connects through the equipment and READY follows; Unload disconnects, and a second Load
+    ' connects again.
     <Test>
     Public Sub LoadReachesReadyAndUnloadDisconnects()
         Dim t As New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device>", "")
@@ -10,5 +11,10 @@ Public Class LifecycleTests
         Assert.AreEqual("ONHOOK", t.Device.GetProperty("DATA").Value("State"))
         Assert.IsTrue(t.Device.Unload().Success)
         Assert.AreEqual("NOENTITY", t.Device.Hangup("x").ErrorCode)
+        t.Events.Clear()
+        Assert.IsTrue(t.Device.Load().Pending)
+        Assert.IsNotNull(t.LastEvent("READY"))
+        Assert.IsTrue(t.Device.MakeCall("202").Success)
+        t.Device.Unload()
     End Sub
 End Class

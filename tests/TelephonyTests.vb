@@ -50,7 +50,7 @@ Public Class TelephonyTests
     End Sub
 
     ' J6: an incoming call answered, sent digits, held, taken back and hung up (then gone: NOENTITY);
-    ' another deflected.
+    ' another deflected, ringing the monitored 203.
     <Test>
     Public Sub CallControl()
         Ready()
@@ -68,12 +68,15 @@ Public Class TelephonyTests
         Reach(a, "")
         Assert.AreEqual("NOENTITY", t.Device.Hangup(id).ErrorCode)
         Dim b As String = HostId(t.Device.Feature("Ring", "5550002"))
+        t.Device.MonitorPeer("203")
         Assert.IsTrue(t.Device.Deflect(Reach(b, "RINGING"), "203").Success)
         Reach(b, "")
+        Assert.IsTrue(t.WaitFor(Function() t.Device.GetPeer("203").Value("State") = "RINGING"))
     End Sub
 
     ' J7: a call held while another is made, then the two transferred together; a consultation set up
-    ' and cancelled; a blind transfer.
+    ' and cancelled, from the consult leg and from the held leg's Cancel action; a blind transfer, ringing
+    ' the monitored 203.
     <Test>
     Public Sub Transfers()
         Ready()
@@ -92,8 +95,16 @@ Public Class TelephonyTests
         Assert.IsTrue(t.Device.TransferCancel(idC, Reach(d, "CONNECTED")).Success)
         Reach(d, "")
         Reach(c, "CONNECTED")
+        Dim e As String = HostId(t.Device.SetupTransfer(idC, "203"))
+        Reach(c, "HELDXFER")
+        Reach(e, "CONNECTED")
+        t.Device.ConnectionCommand(Actions(c, "Cancel"), "")
+        Reach(e, "")
+        Reach(c, "CONNECTED")
+        t.Device.MonitorPeer("203")
         Assert.IsTrue(t.Device.TransferBlind(idC, "203").Success)
         Reach(c, "")
+        Assert.IsTrue(t.WaitFor(Function() t.Device.GetPeer("203").Value("State") = "RINGING"))
     End Sub
 
     ' J8: a consultation set up as a conference and joined.

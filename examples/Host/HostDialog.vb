@@ -15,16 +15,31 @@ Public Class HostDialog
         Control = oControl
         CObj(oControl).m_Device = oDevice
         Text = "Configuration"
-        ClientSize = New Size(oControl.Width + 16, oControl.Height + 48)
         oControl.Location = New Point(8, 8)
-        cmbmode.SetBounds(8, oControl.Bottom + 12, 150, 24)
         btnOK.Text = "OK"
-        btnOK.SetBounds(ClientSize.Width - 84, oControl.Bottom + 10, 76, 26)
         Controls.AddRange(New Control() {oControl, cmbmode, btnOK})
         AcceptButton = btnOK
+        Fit()
         ' The controls BeginInvoke their area reload from SetValues: that needs a window handle.
         Dim h As IntPtr = Handle
         CObj(oControl).SetValues(oDevice.GetProperty("CONFIGURATION").Clone())
+    End Sub
+
+    ' Shown, the control takes the height that what SetValues left visible in it needs (its docked panels
+    ' may need more than its designer size), and the dialog fits around it.
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        Control.PerformLayout()
+        For Each c As Control In Control.Controls
+            If c.Visible Then Control.Height = Math.Max(Control.Height, c.Bottom)
+        Next
+        Fit()
+        MyBase.OnLoad(e)
+    End Sub
+
+    Private Sub Fit()
+        ClientSize = New Size(Control.Width + 16, Control.Height + 48)
+        cmbmode.SetBounds(8, Control.Bottom + 12, 150, 24)
+        btnOK.SetBounds(ClientSize.Width - 84, Control.Bottom + 10, 76, 26)
     End Sub
 
     Public Sub ShowAudio(bShow As Boolean)

@@ -58,6 +58,7 @@ Public Module Program
                 n = sRest.IndexOf(">")
                 While UCDatabase.StringToPacket(sRest.Substring(0, n + 1)).Valid = False
                     n = sRest.IndexOf(">", n + 1)
+                    If n < 0 Then Return "Error: the packet does not close"
                 End While
                 args.Add(UCDatabase.StringToPacket(sRest.Substring(0, n + 1)))
             ElseIf sRest.StartsWith("""") Then

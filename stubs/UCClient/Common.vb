@@ -118,7 +118,8 @@ Namespace UCClient
         End Function
 
         Public Sub TranslateComponent(c As Control)
-            c.Text = Translate(c.Text)
+            ' Only a changed text is set, so a control raises no TextChanged for a text it already has.
+            If Translate(c.Text) <> c.Text Then c.Text = Translate(c.Text)
             For Each child As Control In c.Controls
                 TranslateComponent(child)
             Next

@@ -43,8 +43,16 @@ Public Class Equipment
 
     Public Sub Disconnect() Implements IEquipment.Disconnect
         m_Connected = False
+        ' The devices still monitored go offline with the connection.
+        For Each sDevice As String In m_Monitors.Split(","c)
+            Dim xPacket As New dbPacket("Packet", "UserState=OFFLINE")
+            xPacket.Value("Device") = sDevice
+            If Len(sDevice) > 0 Then Raise("DEVICE", "UPDATE", xPacket)
+        Next
         m_Monitors = ","
         Raise("EQUIPMENT", "UPDATE", New dbPacket("Packet", "Values\State=DISCONNECTED"))
+        ' Called from outside an event, it returns once that update and the events before it are out.
+        If Task.CurrentId Is Nothing Then m_Events.Wait()
     End Sub
 
     Public Function GetDirectory() As dbResult Implements IEquipment.GetDirectory
@@ -68,6 +76,7 @@ Public Class Equipment
     Public Function Monitor(sDevice As String, sOptions As String) As dbResult Implements IEquipment.Monitor
         If Len(sDevice) = 0 OrElse Not m_Devices.HasSubPacket(sDevice) Then Return New dbResult("FAILURE", "NOENTITY")
         m_Monitors = Replace(m_Monitors, "," & sDevice & ",", ",") & sDevice & ","
+        m_Devices.Value(sDevice & "\UserState") = "ONLINE"
         Snapshot(sDevice)
         Return New dbResult("SUCCESS")
     End Function
@@ -76,6 +85,7 @@ Public Class Equipment
         m_Monitors = Replace(m_Monitors, "," & sDevice & ",", ",")
         Dim xPacket As New dbPacket("Packet", "Device=" & sDevice)
         xPacket.Value("State") = "OFFLINE"
+        xPacket.Value("UserState") = "OFFLINE"
         Raise("DEVICE", "UPDATE", xPacket)
     End Sub
 
@@ -156,6 +166,10 @@ Public Class Equipment
                     SetState(xCall, "HELD")
                 Case "HANGUP", "DEFLECT", "TRANSFERBLIND"
                     Drop(xCall)
+                    ' A deflected or transferred call rings on at the destination when it is a device here.
+                    If sCommand <> "HANGUP" AndAlso Len(sDest) > 0 AndAlso m_Devices.HasSubPacket(sDest) Then
+                        NewCall(sDest, "Incoming", IIf(xCall.Value("Direction") = "Incoming", xCall.Value("CallerTel"), xCall.Value("CalledTel")), sDest, "RINGING")
+                    End If
                 Case "SETUPTRANSFER", "SETUPCONFERENCE"
                     SetState(xCall, "HELDXFER")
                     xCall = Dial(sDevice, sDest)
@@ -163,7 +177,10 @@ Public Class Equipment
                     Drop(xCall)
                     Drop(xConsult)
                 Case "TRANSFERCANCEL"
-                    If xConsult.Valid Then Drop(xConsult)
+                    ' The held leg's own Cancel names it as both legs: the consult is the device's other call.
+                    Dim sHeld As String = xCall.Value("Connection")
+                    If xConsult.Value("Connection") = sHeld Then xConsult = m_Calls.SubPackets.Find(Function(x) x.Value("Device") = sDevice And x.Value("Connection") <> sHeld)
+                    If xConsult?.Valid Then Drop(xConsult)
                     SetState(xCall, "CONNECTED")
                 Case "CONFERENCECOMPLETE"
                     SetState(xCall, "CONFERENCED")
