@@ -119,7 +119,8 @@ Namespace UCClient
 
         Public Sub TranslateComponent(c As Control)
             ' Only a changed text is set, so a control raises no TextChanged for a text it already has.
-            If Translate(c.Text) <> c.Text Then c.Text = Translate(c.Text)
+            Dim sText As String = Translate(c.Text)
+            If sText <> c.Text Then c.Text = sText
             For Each child As Control In c.Controls
                 TranslateComponent(child)
             Next

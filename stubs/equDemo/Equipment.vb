@@ -45,9 +45,10 @@ Public Class Equipment
         m_Connected = False
         ' The devices still monitored go offline with the connection.
         For Each sDevice As String In m_Monitors.Split(","c)
+            If Len(sDevice) = 0 Then Continue For
             Dim xPacket As New dbPacket("Packet", "UserState=OFFLINE")
             xPacket.Value("Device") = sDevice
-            If Len(sDevice) > 0 Then Raise("DEVICE", "UPDATE", xPacket)
+            Raise("DEVICE", "UPDATE", xPacket)
         Next
         m_Monitors = ","
         Raise("EQUIPMENT", "UPDATE", New dbPacket("Packet", "Values\State=DISCONNECTED"))
@@ -108,7 +109,7 @@ Public Class Equipment
             If xCall.Value("Device") = sDevice Then
                 If s = "HELDXFER" Then s = "HELD"
                 If s <> "HELD" And s <> "RINGING" Then s = "OFFHOOK"
-            ElseIf IIf(xCall.Value("Direction") = "Incoming", xCall.Value("CallerTel"), xCall.Value("CalledTel")) = sDevice Then
+            ElseIf FarParty(xCall) = sDevice Then
                 s = IIf(s = "RINGBACK", "RINGING", "OFFHOOK")
             Else
                 Continue For
@@ -116,6 +117,11 @@ Public Class Equipment
             If InStr(sOrder, s) > InStr(sOrder, sState) Then sState = s
         Next
         Return sState
+    End Function
+
+    ' The other party of the device's call: its caller when incoming, else the number called.
+    Private Function FarParty(xCall As dbPacket) As String
+        Return IIf(xCall.Value("Direction") = "Incoming", xCall.Value("CallerTel"), xCall.Value("CalledTel"))
     End Function
 
     ' Monitored devices whose state has changed are reported.
@@ -168,7 +174,7 @@ Public Class Equipment
                     Drop(xCall)
                     ' A deflected or transferred call rings on at the destination when it is a device here.
                     If sCommand <> "HANGUP" AndAlso Len(sDest) > 0 AndAlso m_Devices.HasSubPacket(sDest) Then
-                        NewCall(sDest, "Incoming", IIf(xCall.Value("Direction") = "Incoming", xCall.Value("CallerTel"), xCall.Value("CalledTel")), sDest, "RINGING")
+                        NewCall(sDest, "Incoming", FarParty(xCall), sDest, "RINGING")
                     End If
                 Case "SETUPTRANSFER", "SETUPCONFERENCE"
                     SetState(xCall, "HELDXFER")
