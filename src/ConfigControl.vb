@@ -631,6 +631,7 @@ ErrorHandler:
                 Windows.Forms.Application.DoEvents()
             End If
         End While
+        rdrZipMain.Close()
         locCountry.Enabled = True
         locArea.Enabled = True
 
@@ -656,6 +657,7 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         gLocPath = My.Application.Info.DirectoryPath + "\"
+        gLocConn.Close()
         gLocConn = New System.Data.OleDb.OleDbConnection
         If Environment.Is64BitProcess Then
             gLocConn.ConnectionString = "Provider=Microsoft.Ace.Oledb.12.0;Data source=" + gLocPath + "Areas.lib"
@@ -680,6 +682,7 @@ ErrorHandler:
             clsLoc.StdAccess = rdrZipMain!StdAccess & ""
             locCountry.Items.Add(clsLoc)
         End While
+        rdrZipMain.Close()
         Exit Sub
 ErrorHandler:
         DealError(Err.Description + "  @  InitLocation")

@@ -58,7 +58,7 @@ Public Class ConfigControl2
         End If
 
         Select Case sDirID
-            Case "EQUBROADSOFT", "EQUBROADSOFT2", "EQUBROADSOFT3"
+            Case "EQUBROADSOFT", "EQUBROADSOFT2", "EQUBROADSOFT2T", "EQUBROADSOFT3"
                 m_Config.Value("User", True) = Trim(txtDevice.Text)
                 m_Config.Value("Device", True) = ""
             Case "EQUNETSAPIENS"
@@ -591,6 +591,7 @@ ErrorHandler:
                 Application.DoEvents()
             End If
         End While
+        oRdr.Close()
 
         locCountry.Enabled = True
         locArea.Enabled = True
@@ -670,6 +671,7 @@ ErrorHandler:
                 locCountry.Items.Add(Item)
 
             End While
+            oRdr.Close()
         End If
 
         ' The saved country Id takes priority, then the branding default. Areas are filled by the
@@ -690,12 +692,13 @@ ErrorHandler:
 
     ''' <summary>
     ''' Handles both the username and the password box. PasswordFail is reset to "0" as soon as
-    ''' either field differs from the stored value.
+    ''' either field differs from the stored value, but not while SetValues fills them.
     ''' </summary>
     Private Sub txtPassword_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtDevice.TextChanged, txtPassword.TextChanged
         '--------------------------------------------------------------------------------
         On Error GoTo ErrorHandler
 
+        If bIgnoreChange Then Exit Sub
         If ((txtPassword.Text = Common.DecodeText(Trim(m_Config.Value("Password"))))) And (txtDevice.Text = m_Config.Value("User")) Then
             Exit Sub
         End If

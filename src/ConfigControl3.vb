@@ -106,6 +106,7 @@ L_Error:
                 Application.DoEvents()
             End If
         Loop
+        rdr.Close()
         locCountry.Enabled = True
         locArea.Enabled = True
         Dim v As String = m_Config("LocationAreaId")
@@ -131,6 +132,7 @@ L_Error:
     Public Sub InitLocation()
         On Error GoTo L_Error
         gLocPath = My.Application.Info.DirectoryPath & "\"
+        gLocConn.Close()
         gLocConn = New OleDb.OleDbConnection
         ' Jet 4.0 exists only for 32-bit processes, so 64-bit processes use ACE.
         If Environment.Is64BitProcess Then gLocConn.ConnectionString = "Provider=Microsoft.Ace.Oledb.12.0;Data source=" & gLocPath & "Areas.lib" Else gLocConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data source=" & gLocPath & "Areas.lib"
@@ -147,6 +149,7 @@ L_Error:
             oLocation.Prefix = IIf((rdr("StdAccess") & "") <> "1", rdr("StdAccess") & "", "")
             locCountry.Items.Add(oLocation)
         Loop
+        rdr.Close()
         Exit Sub
 L_Error:
         DealError(Err.Description & "  @  InitLocation")

@@ -254,10 +254,11 @@ ErrorHandler:
                         dContact = SubPacket("Call\CalledContact")
                 End Select
                 If dContact Is Nothing Then Return ""
-                ' Name is used only when DisplayName is non-empty and Name does not start with
-                ' "(". Otherwise DisplayTel is returned, falling back to Tel when it is
+                ' Name is used only when DisplayName and Name are non-empty and Name does not
+                ' start with "(". Otherwise DisplayTel is returned, falling back to Tel when it is
                 ' missing.
                 If Len(dContact.Value("DisplayName")) > 0 _
+                        AndAlso Len(dContact.Value("Name")) > 0 _
                         AndAlso Left(dContact.Value("Name"), 1) <> "(" _
                 Then Return dContact.Value("Name")
                 Return dContact.Value("DisplayTel", dContact.Value("Tel"))

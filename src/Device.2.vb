@@ -47,8 +47,8 @@ Partial Public Class Device
         sNumber = Vars.Value("Number")
         If Len(sNumber) > 0 Then
             ' A number on a Ringing or Queued connection belongs to the far caller. In any other
-            ' state it is the number called.
-            If InStr(",Ringing,Queued,", "," & sState & ",", vbTextCompare) > 0 Then
+            ' state it is the number called. An UPDATE is judged by the connection's stored state.
+            If InStr(",Ringing,Queued,", "," & IIf(sState = "UPDATE", GetConnectionFromHostId(HostId).State, sState) & ",", vbTextCompare) > 0 Then
                 Vars.Value("Call\CallerTel") = sNumber
             Else
                 Vars.Value("Call\CalledTel") = sNumber
@@ -91,8 +91,8 @@ Partial Public Class Device
                     Else
                         ReDim Preserve Connections(i)
                         Connections(i) = New Connection
-                        Connections(i).Value("Start") = Now.ToUniversalTime
                     End If
+                    Connections(i).Value("Start") = Now.ToUniversalTime
                     If Len(Connections(i).Value("Id")) = 0 Then
                         Connections(i).Value("Id") = GetGuid(False)
                     End If
@@ -268,19 +268,19 @@ err:
         End If
         Select Case sState
             Case "DIALBACK"
-                sActions = "Answer;Hangup"
+                sActions = "Answer;Hangup;"
             Case "TRANSFERING"
                 sActions = "Cancel"
             Case "COMPLETED"
                 sActions = "Edit call"
             Case "CONFERENCED", "CONNECTED"
                 ' The capability filters below match entries including their trailing ";", so any
-                ' edit to these lists must keep that spelling.
+                ' edit to these lists must keep that spelling (the lists ending in Hangup end in ";").
                 sActions = "Hangup;Hold;Consult,MakeCall(Consult);Transfer,MakeCall(Transfer);Conference,MakeCall(Conference);Feature,MakeCall(Feature);Send digits,SendDigits()"
             Case "DIALTONE"
                 sActions = "Make call;Hangup;"
             Case "DISCONNECTED"
-                sActions = "Hangup"
+                sActions = "Hangup;"
             Case "HELD"
                 sActions = "Unhold;Make call;"
             Case "RINGING"
@@ -288,7 +288,7 @@ err:
             Case "HELDXFER"
                 sActions = "Make call;Cancel;"
             Case Else
-                sActions = "Hangup"
+                sActions = "Hangup;"
         End Select
         ' While another connection is held, these actions finish or abandon a consult instead of
         ' the normal ones.

@@ -108,9 +108,9 @@ Partial Public Class Device
 			Return New dbResult("FAILURE", "NOROWS")
 		End If
 
-		' This turns the page number into the count of rows to skip, at a fixed 50 per page
-		' whatever iMaxRows is. For example, page 3 skips 100 rows. Page 1, 0 or less skips none.
-		iPageNo = (iPageNo - 1) * 50
+		' This turns the page number into the count of rows to skip, iMaxRows per page, or 50
+		' when none is given. For example, page 3 of 50 skips 100 rows. Page 1, 0 or less skips none.
+		iPageNo = (iPageNo - 1) * IIf(iMaxRows > 0, iMaxRows, 50)
 		If iMaxRows <= 0 Then
 			iMaxRows = 50
 		End If
@@ -159,6 +159,7 @@ Partial Public Class Device
 
 		End While
 
+		dataReader.Close()
 		xCommand.Dispose()
 
 		Return New dbResult("SUCCESS", ThisResponse)

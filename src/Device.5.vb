@@ -233,7 +233,9 @@ done:
         AppendLog("Connecting")
         m_Equipment.Connect()
 
-        ' The first tick comes after 60 seconds, then one every 60 seconds.
+        ' The first tick comes after 60 seconds, then one every 60 seconds. A timer left by an
+        ' earlier Load that did not unload is stopped first.
+        If Not m_DirTimer Is Nothing Then m_DirTimer.Dispose()
         m_DirTimer = New System.Threading.Timer(New TimerCallback(AddressOf DirTimer_Tick), Nothing, 60000, 60000)
 
         Return New dbResult("PENDING")

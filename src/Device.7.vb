@@ -362,7 +362,7 @@ Err_:
                 m_Equipment.FeatureCommand(p)
 
             Case "ADUSER"
-                If gAdUser IsNot Nothing Then
+                If value IsNot Nothing Then
                     gAdUser = value.clone
                 End If
 

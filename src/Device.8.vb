@@ -653,6 +653,7 @@ failed:
 
         ' ShowDialog blocks until the dialog closes, so ConfigTemp is read only afterwards.
         frmDialog.ShowDialog()
+        frmDialog.Dispose()
 
         Return New dbResult("SUCCESS", ConfigTemp)
 failed:

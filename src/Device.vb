@@ -119,7 +119,7 @@ Partial Public Class Device
         ByVal hLineApp As Integer,
         ByVal dwDeviceID As Integer,
         ByVal dwAPIVersion As Integer,
-        ByRef lpszAddressIn As String,
+        ByVal lpszAddressIn As String,
         ByVal dwCard As Integer,
         ByVal dwTranslateOptions As Integer,
         ByRef lpTranslateOutput As LINETRANSLATEOUTPUT) As Int32
@@ -215,7 +215,7 @@ L1:
                             GetConnection = New Connection(v)
                             Exit Function
                         ElseIf Len(ConnectionId) = 0 AndAlso
-                            (InStr(State & ",", oConnection.Value("State") & ",", CompareMethod.Text) Or
+                            (InStr("," & State & ",", "," & oConnection.Value("State") & ",", CompareMethod.Text) Or
                             (Len(State) = 0)) Then
                             ' With no id given, the first connection in array order whose state
                             ' appears in the comma-separated State list is returned, or simply the
@@ -308,16 +308,18 @@ L0:
         DealError(Err.Description & " @ GetConnection (Index)")
         Resume Next
 L1:
-        For Each oConnection As Connection In Connections
-            If Not oConnection Is Nothing AndAlso Len(oConnection.Id) > 0 Then
-                iCount = iCount + 1
-                If iCount = iIndex Then
-                    Dim v As dbPacket = oConnection.Clone
-                    AddCallActions(v)
-                    Return New Connection(v)
+        SyncLock Connections.SyncRoot
+            For Each oConnection As Connection In Connections
+                If Not oConnection Is Nothing AndAlso Len(oConnection.Id) > 0 Then
+                    iCount = iCount + 1
+                    If iCount = iIndex Then
+                        Dim v As dbPacket = oConnection.Clone
+                        AddCallActions(v)
+                        Return New Connection(v)
+                    End If
                 End If
-            End If
-        Next
+            Next
+        End SyncLock
         Return Nothing
     End Function
 

@@ -49,9 +49,9 @@ Public Class frmContact
         If m_Translate IsNot Nothing Then m_Translate.TranslateComponent(Me)
 
         Dim s As String = "Company,Contact,Individual"
-        ' A Source value on the packet replaces the three default types. Split always yields at
+        ' A Types value on the packet replaces the three default types. Split always yields at
         ' least one item, so Items(0) below exists.
-        s = Packet.Value("Source", s)
+        s = Packet.Value("Types", s)
         For Each item As String In s.Split(",")
             Dim typePacket As New dbPacket
             typePacket.Value("Id") = item

@@ -87,7 +87,7 @@ Partial Friend Class frmFeatures
 
         If configuration IsNot Nothing And Branding IsNot Nothing Then
             m_url = configuration.Value("Xsi", configuration.Value("Ip", Nothing))
-            Dim protocol As String = "http://"
+            Dim protocol As String = "https://"
 
             If InStr(m_url, "//") > 0 Then
                 protocol = Strings.Left(m_url, InStr(m_url, "//") + 1)
@@ -95,11 +95,11 @@ Partial Friend Class frmFeatures
             End If
 
 
-            ' Adds the branded actions path only when nothing follows the first "/". For "host",
-            ' Len is 4 and InStr("host/", "/") is 5, so it becomes
+            ' Adds the branded actions path only when nothing follows the first "/". For "host" or
+            ' "host/", Len is at most InStr("host/", "/") = 5, so it becomes
             ' "host/com.broadsoft.xsi-actions". For "host/x", 6 > 5, so the address is kept as it
             ' is.
-            If Len(m_url) <= InStr(m_url & "/", "/") Then m_url &= "/" & Branding.GetText("XsiActions", "com.broadsoft.xsi-actions")
+            If Len(m_url) <= InStr(m_url & "/", "/") Then m_url = Strings.Left(m_url & "/", InStr(m_url & "/", "/")) & Branding.GetText("XsiActions", "com.broadsoft.xsi-actions")
             ' Drops one trailing "/" so the join below does not produce "//".
             If Strings.Right(m_url, 1) = "/" Then m_url = Strings.Left(m_url, Len(m_url) - 1)
 

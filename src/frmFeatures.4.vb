@@ -314,7 +314,6 @@ LocalError:
         sTemp = readStream.ReadToEnd
         readStream.Close()
         stream.Close()
-        myResp.Close()
 
         Dim xResp As UCClient.dbPacket = UCClient.UCDatabase.StringToPacket(sTemp)
 
@@ -323,6 +322,7 @@ LocalError:
             ' "A" & vbCrLf & "B".
             sErr &= IIf(Len(sErr) > 0, vbCrLf, "") & xResp.Value("summary")
         End If
+        myResp.Close()
         Return xResp
 
         Exit Function

@@ -94,8 +94,9 @@ Err_:
     Public Function ImportContact(xContact As UCClient.dbPacket) As Boolean
         On Error GoTo Err_
 
-        ' The company is folded into the name, e.g. "Ann" + "Acme" gives "Ann, Acme". An empty
-        ' name gives "Acme".
+        ' The company is folded into the name of a copy, e.g. "Ann" + "Acme" gives "Ann, Acme", so a
+        ' failed contact is kept as it was read. An empty name gives "Acme".
+        xContact = xContact.Clone
         If Len(xContact.Value("Company")) Then
             If Len(xContact.Value("Contact")) > 0 Then
                 xContact.Value("Contact") = xContact.Value("Contact") & ", " & xContact.Value("Company")

@@ -69,10 +69,13 @@ Public Class ConfigTests
 
     ' J20 ConfigControl2: servers from the branding EWS/XSI lists, the forgotten-password link, countries of
     ' branding Country; GetValues gives Ip/Xsi/XsiPort with the user's EWS-<domain>, and the LAB- ones for a LAB: user.
+    ' Filling it leaves a password failure marked; the CTI-TLS method stores the username as User.
     <Test>
     Public Sub ConfigControl2ServerListAndLabVariants()
-        Dim t As New TestDevice("<Equipment>EQUBROADSOFT2,EQUBROADSOFT3</Equipment><Method>EQUBROADSOFT3</Method><IP>ews2.example.net</IP><User>bob@acme.example</User>", sCC2)
+        Dim t As New TestDevice("<Equipment>EQUBROADSOFT2,EQUBROADSOFT2T,EQUBROADSOFT3</Equipment><Method>EQUBROADSOFT3</Method><IP>ews2.example.net</IP><User>bob@acme.example</User><Password>" & EncodeText("secret") & "</Password>", sCC2)
+        Registry.SetValue("HKEY_CURRENT_USER\Software\UC", "PasswordFail", "1")
         Using f As Host.HostDialog = Open(t, "CONFIGURATIONCONTROL")
+            Assert.AreEqual("1", Registry.GetValue("HKEY_CURRENT_USER\Software\UC", "PasswordFail", ""))
             Dim c As Control = f.Control
             Assert.IsInstanceOf(Of devEquipment.ConfigControl2)(c)
             Assert.AreEqual("Main|Backup", Items(c, "cmbServer"))
@@ -84,6 +87,9 @@ Public Class ConfigTests
             Assert.AreEqual("ews.acme.example|xsi2.example.net|8443|bob@acme.example|0|220|00|0|21", Values(CObj(c).GetValues(), "Ip", "Xsi", "XsiPort", "User", "Lab", "LocationCountryId", "InternationalAccess", "StdAccess", "LocationAreaId"))
             Ctl(c, "txtDevice").Text = "LAB:bob@acme.example"
             Assert.AreEqual("ews.lab.example|xsi.lab.example|bob@acme.example|1", Values(CObj(c).GetValues(), "Ip", "Xsi", "User", "Lab"))
+            SetComboId(Ctl(c, "cmbMethod"), "EQUBROADSOFT2T")
+            Ctl(c, "txtDevice").Text = "carol@acme.example"
+            Assert.AreEqual("carol@acme.example|", Values(CObj(c).GetValues(), "User", "Device"))
         End Using
     End Sub
 

@@ -41,7 +41,8 @@ Public Class FeaturesTests
 
     ' J19b: the dialog opens with the password as stored (every request passes the server's Basic check)
     ' and the tabs the answers enable; for PartnerId GAMMA the Anywhere grid hides its three option columns.
-    ' A forwarding and a DND change with OK is PUT and reads back next time; Cancel sends nothing.
+    ' A forwarding, a DND, a Busy and an Unavailable change with OK is PUT (the flags as schema booleans)
+    ' and reads back next time; Cancel sends nothing.
     <Test>
     Public Sub CallSettingsArePutAndReadBack()
         Ready("<Text Key=""PartnerId"">GAMMA</Text>")
@@ -59,21 +60,38 @@ Public Class FeaturesTests
         Ctl(f, "chkForwardAll").Checked = True
         Ctl(f, "txtForwardAll").Text = "5550001"
         Ctl(f, "chkDnd").Checked = True
+        Ctl(f, "txtBusyExclude1").Text = "5550009"
+        Ctl(f, "txtUnavailExclude1").Text = "5550008"
         Ctl(f, "OK").PerformClick()
         Assert.IsTrue(f.IsDisposed)
-        Assert.AreEqual("CallForwardingAlways 200;CallForwardingBusy 200;CallForwardingNoAnswer 200;CallForwardingNotReachable 200;DoNotDisturb 200;CallingLineIDDeliveryBlocking 200", Since(13))
+        Assert.AreEqual("CallForwardingAlways 200;CallForwardingBusy 200;CallForwardingNoAnswer 200;CallForwardingNotReachable 200;DoNotDisturb 200;CallingLineIDDeliveryBlocking 200;busy 200;unavailable 200", Since(13))
 
         f = Open()
         Assert.IsTrue(Ctl(f, "chkForwardAll").Checked)
         Assert.AreEqual("5550001", Ctl(f, "txtForwardAll").Text)
         Assert.IsFalse(Ctl(f, "chkForwardBusy").Checked)
         Assert.IsTrue(Ctl(f, "chkDnd").Checked)
+        Assert.AreEqual("5550009|5550008", Ctl(f, "txtBusyExclude1").Text & "|" & Ctl(f, "txtUnavailExclude1").Text)
         Dim n As Integer = s.Requests().Count
         Ctl(f, "chkDnd").Checked = False
         Ctl(f, "Cancel").PerformClick()
         Assert.IsTrue(f.IsDisposed)
         Threading.Thread.Sleep(500)
         Assert.AreEqual(n, s.Requests().Count)
+    End Sub
+
+    ' The server address as configured: a trailing slash joins the actions path with one slash; with no
+    ' scheme, the password is not sent in plain HTTP.
+    <Test>
+    Public Sub ServerAddressFormsKeepPathAndCredential()
+        Ready("")
+        t.Device.GetProperty("CONFIGURATION").Value("Xsi") = s.Url & "/"
+        Ctl(Open(), "Cancel").PerformClick()
+        Assert.AreEqual(13, s.Requests().Count)
+        Assert.IsTrue(s.Requests().All(Function(x) x.StartsWith("GET /com.broadsoft.xsi-actions/v2.0/user/alice/")), String.Join(";", s.Requests()))
+        t.Device.GetProperty("CONFIGURATION").Value("Xsi") = Mid(s.Url, Len("http://") + 1)
+        Ctl(Open(), "Cancel").PerformClick()
+        Assert.AreEqual(13, s.Requests().Count)
     End Sub
 
     ' Sets the password tab and presses OK.

@@ -6,9 +6,9 @@ Public Class LocationTests
     Private t As TestDevice
 
     ' A device whose location is that Areas.lib area, loaded to READY; sConfig adds to its configuration.
-    Private Function Loaded(sAreaId As String, Optional sConfig As String = "") As devEquipment.Device
+    Private Function Loaded(sAreaId As String, Optional sConfig As String = "", Optional sBranding As String = "") As devEquipment.Device
         Unload()
-        t = New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device><LocationAreaId>" & sAreaId & "</LocationAreaId>" & sConfig, "")
+        t = New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device><LocationAreaId>" & sAreaId & "</LocationAreaId>" & sConfig, sBranding)
         t.LoadReady()
         Return t.Device
     End Function
@@ -80,13 +80,15 @@ Public Class LocationTests
 
     ' J22 US rules: New York dials home and overlay codes as 10 digits, others "1" + 10; Alaska (rule
     ' "7", LocalAreas "907,2065", trunk 9) dials a local area code or number start as 7 digits and
-    ' strips a typed trunk before adding it.
+    ' strips a typed trunk before adding it; so also when the area comes from the device's own number.
     <Test>
     Public Sub UsDialingRules()
         Assert.AreEqual("2125551234|6465551234|13125551234|13125551234|2125551234|011442079460000",
                         Dialled(Loaded("1"), "212 555 1234|646 555 1234|312 555 1234|+1 312 555 1234|+1 212 555 1234|+44 20 7946 0000"))
         Assert.AreEqual("95551234|95551234|912064441234|913125551234",
                         Dialled(Loaded("5", "<TrunkAccess>9</TrunkAccess>"), "907 555 1234|206 555 1234|206 444 1234|9 312 555 1234"))
+        Assert.AreEqual("5551234|12064441234", Dialled(Loaded("", "<LocationNumber>+1 907 555 0000</LocationNumber>", "<Text Key=""DeviceLocation"">1</Text>"),
+                        "206 555 1234|206 444 1234"))
     End Sub
 
     ' J22 Russia and Italy: Moscow dials its own area as 7 digits and others with "8" (a typed "8"

@@ -141,7 +141,8 @@ Public Class TelephonyTests
         Reach(b, "")
     End Sub
 
-    ' J10: the connection queries, and the CONNECTIONUPDATE, CONNECTIONREMOVE and STATEUPDATE events.
+    ' J10: the connection queries, and the CONNECTIONUPDATE, CONNECTIONREMOVE and STATEUPDATE events; the
+    ' equipment's number update for a ringing call names the caller.
     <Test>
     Public Sub ConnectionQueriesAndEvents()
         Ready()
@@ -162,6 +163,11 @@ Public Class TelephonyTests
         Assert.AreEqual(1, t.Device.ConnectionsCount)
         Assert.IsTrue(t.Device.Hangup(idA).Success)
         Assert.IsTrue(t.WaitFor(Function() t.LastEvent("STATEUPDATE").Value("State") = "ONHOOK"))
+        Dim c As String = HostId(t.Device.Feature("Ring", "5550001"))
+        Reach(c, "RINGING")
+        GetType(devEquipment.Device).GetMethod("m_Equipment_EquipmentEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(t.Device,
+            {UCDatabase.StringToPacket("<Packet><Entity>CONNECTION</Entity><Event>UPDATE</Event><Connection>" & c & "</Connection><Device>201</Device><State>UPDATE</State><Number>5559999</Number></Packet>")})
+        Assert.AreEqual("5559999", t.Device.GetConnectionFromHostId(c).Value("Call\CallerTel"))
     End Sub
 
     ' J11: recording paused and resumed on a connected call; the equipment's events pass up.
@@ -247,12 +253,13 @@ Public Class TelephonyTests
         My.Computer.Registry.SetValue(sKey, "Migration", "1")
         Try
             Ready("<Text Key=""DeviceAb"">1</Text>")
-            Dim sId As String = t.Device.Save("Contact", "", UCDatabase.StringToPacket("<Values><DisplayName>Dan Day</DisplayName><Telephone>5559876</Telephone></Values>")).Value("Id")
+            Dim sId As String = t.Device.Save("Contact", "", UCDatabase.StringToPacket("<Values><DisplayName>Dan Day</DisplayName><Telephone>5559876</Telephone><Source>Personal</Source><Type>Contact</Type></Values>")).Value("Id")
             Assert.AreEqual(sId, t.LastEvent("CONTACTUPDATE").Value("Id"))
             Assert.AreEqual(sId, t.Device.Search("Contact", New dbFilter("Who", "dan")).FirstEntity.Value("Id"))
             Assert.AreEqual("Dan Day", t.Device.GetContactData("Contact", sId).Value("DisplayName"))
             Assert.IsTrue(t.Device.DoAction("SHOWCONTACT", sId).Success)
             Dim f As Form = Application.OpenForms.OfType(Of devEquipment.frmContact).Last()
+            Assert.AreEqual("Contact", Ctl(f, "inpType").Text)
             f.Close()
             Assert.IsTrue(t.Device.Delete("Contact", sId).Success)
             Assert.IsFalse(t.Device.Search("Contact", New dbFilter("Who", "dan")).Success)
@@ -278,7 +285,8 @@ Public Class TelephonyTests
     End Sub
 
     ' With no id ("*") a command takes the leg in the state it needs: Hangup a connected one, Unhold a
-    ' held one, Answer a ringing one.
+    ' held one, Answer a ringing one; a lookup by state takes only a state listed whole. A call in the
+    ' place an ended one left has its start time.
     <Test>
     Public Sub StateFiltersPickTheLeg()
         Ready()
@@ -288,16 +296,24 @@ Public Class TelephonyTests
         Assert.AreEqual("NOENTITY", t.Device.Unhold("*").ErrorCode)
         Assert.IsTrue(t.Device.Answer("*").Success)
         Reach(a, "CONNECTED")
+        Assert.IsNull(t.Device.GetConnection("", "DISCONNECTED"))
+        Reach(HostId(t.Device.Feature("Ring", "5550002")), "RINGING")
         Assert.IsTrue(t.Device.Hangup("*").Success)
         Reach(a, "")
+        Dim c As String = HostId(t.Device.Feature("Ring", "5550003"))
+        Reach(c, "RINGING")
+        Assert.AreNotEqual("", t.Device.GetConnectionFromHostId(c).Value("Start"))
     End Sub
 
-    ' Branding CanAnswer=0 takes Answer from a ringing call's actions.
+    ' Branding CanAnswer=0 takes Answer from a ringing call's actions; with the Hangup capability off, a
+    ' dialling call offers no Hangup.
     <Test>
     Public Sub CapabilitiesFilterTheActions()
-        Ready("<Text Key=""CanAnswer"">0</Text>")
+        Ready("<Text Key=""CanAnswer"">0</Text>", "<Capabilities><Hangup>No</Hangup></Capabilities>")
         Dim a As String = HostId(t.Device.Feature("Ring", "5550001"))
         Reach(a, "RINGING")
         Assert.AreEqual("Deflect", Actions(a))
+        HostId(t.Device.MakeCall("5551234"))
+        StringAssert.DoesNotContain("<Text>Hangup</Text>", t.WaitEvent(Function(x) x.Value("State") = "RINGBACK").OuterXml)
     End Sub
 End Class

@@ -1,6 +1,7 @@
 ' Stand-in for two servers that are not to be had, in memory and on 127.0.0.1 only:
 ' - the BroadWorks XSI-Actions server that frmFeatures talks to: the services it reads and writes under
-'   /<actions path>/v2.0/user/<user>/, with Basic credentials, errors as an ErrorInfo summary;
+'   /<actions path>/v2.0/user/<user>/, with Basic credentials, errors as an ErrorInfo summary; as the real
+'   server's schema, a boolean is only true/false/1/0, so a body with a capitalised True or False is refused;
 ' - the cloud contacts API that the Device's Cloud* members call (JSON): under <base>/<key>/contacts,
 '   GET ?Id=|Who=&Where=&What=&Telephone= answers the matching contacts, PUT /<id> stores one, DELETE /<id>
 '   removes one. Only the keys given on the command line are held.
@@ -82,6 +83,7 @@ Module Server
             Return ErrorInfo(401, "Authentication failed", iStatus)
         End If
         Dim xBody As XElement = If(sBody = "", Nothing, XDocument.Parse(sBody).Root)
+        If xBody IsNot Nothing AndAlso xBody.Descendants().Any(Function(e) Not e.HasElements AndAlso (e.Value = "True" Or e.Value = "False")) Then Return ErrorInfo(400, "Invalid boolean", iStatus)
         Dim m As Match = Regex.Match(sPath, "^services/broadworksanywhere/location/(.+)$")
         If sMethod = "GET" AndAlso sPath = "services" Then
             Return New XElement(Xsi + "Services", Services.Select(Function(s) s.Split("/"c, "|"c)(0)).Distinct().Select(

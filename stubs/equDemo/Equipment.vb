@@ -2,7 +2,7 @@
 ' system or driver is to be had. It keeps in memory the devices, calls, contacts and call history made from
 ' the configuration it is given and the commands it is sent, and raises its events in order on a worker
 ' thread. Configuration read: Device, DeviceName, Extensions (entries with ShortName and Name), Outgoings,
-' AcdGroups, Acd, LocationNumber, AvailabilityText\<state>, LockedStates\<state>.
+' AcdGroups, Acd, LocationNumber, AvailabilityText\<state>, LockedStates\<state>, Capabilities\<name> (else Yes).
 ' The feature "Ring <number> [<device>]" makes <number> ring the device (by default the sender's own).
 Imports UCClient
 Imports UCClient.Interfaces
@@ -342,7 +342,7 @@ Public Class Equipment
             Case "CAPABILITIES"
                 Dim xCaps As New dbPacket("Capabilities")
                 For Each s As String In Split("Answer Hangup Hold Deflect Pickup BlindTransfer Consult Conference DTMF")
-                    xCaps.Value(s) = "Yes"
+                    xCaps.Value(s) = m_Config.Value("Capabilities\" & s, "Yes")
                 Next
                 Return xCaps
             Case "OUTGOINGS"
