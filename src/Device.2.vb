@@ -48,7 +48,7 @@ Partial Public Class Device
         If Len(sNumber) > 0 Then
             ' A number on a Ringing or Queued connection belongs to the far caller. In any other
             ' state it is the number called. An UPDATE is judged by the connection's stored state.
-            If InStr(",Ringing,Queued,", "," & IIf(sState = "UPDATE", GetConnectionFromHostId(HostId).State, sState) & ",", vbTextCompare) > 0 Then
+            If InStr(",Ringing,Queued,", "," & If(sState = "UPDATE", GetConnectionFromHostId(HostId).State, sState) & ",", vbTextCompare) > 0 Then
                 Vars.Value("Call\CallerTel") = sNumber
             Else
                 Vars.Value("Call\CalledTel") = sNumber

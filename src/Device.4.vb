@@ -108,12 +108,12 @@ Partial Public Class Device
 			Return New dbResult("FAILURE", "NOROWS")
 		End If
 
-		' This turns the page number into the count of rows to skip, iMaxRows per page, or 50
-		' when none is given. For example, page 3 of 50 skips 100 rows. Page 1, 0 or less skips none.
-		iPageNo = (iPageNo - 1) * IIf(iMaxRows > 0, iMaxRows, 50)
 		If iMaxRows <= 0 Then
 			iMaxRows = 50
 		End If
+		' This turns the page number into the count of rows to skip, iMaxRows per page (50 when
+		' none is given). For example, page 3 of 50 skips 100 rows. Page 1, 0 or less skips none.
+		iPageNo = (iPageNo - 1) * iMaxRows
 		While dataReader.Read
 
 			If iPageNo > 0 Then
