@@ -10,7 +10,7 @@ Partial Public Class Device
 
         Dim xOutgoing As dbPacket
         Dim nDistance As Double
-        Dim nDenote As Double
+        Dim nBestDistance As Double
         Dim xLocation As dbPacket
         Dim sCountryCode As String
         Dim sSearch As String
@@ -42,7 +42,7 @@ Partial Public Class Device
                         ' 9999 acts as the "nothing found yet" distance, so any candidate whose
                         ' squared distance is below it can win. Candidates at 9999 or more are
                         ' never picked by distance.
-                        nDenote = 9999
+                        nBestDistance = 9999
                         xLocation = GetLocation(sNumber, m_LocationId, False)
                         sCountryCode = xLocation.Value("Country\Code")
 
@@ -89,8 +89,8 @@ Partial Public Class Device
                                         nDistance = (Math.Abs(xLocation.Value("Area\Longitude") - xOutgoing.Value("Longitude")) ^ 2) + (Math.Abs(xLocation.Value("Area\Latitude") - xOutgoing.Value("Latitude")) ^ 2)
 
                                         ' Strict less-than keeps the earlier entry on a tie.
-                                        If nDistance < nDenote Then
-                                            nDenote = nDistance
+                                        If nDistance < nBestDistance Then
+                                            nBestDistance = nDistance
                                             xResult = xOutgoing
                                         End If
                                     End If

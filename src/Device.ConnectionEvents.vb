@@ -250,7 +250,7 @@ err:
         Dim sAction As String
         Dim xActions As New dbPacket("Actions")
         Dim sActions As String
-        Dim sIncoming As String
+        Dim sCommand As String
         Dim sId As String
         Dim sState As String
         Dim sOptions As String
@@ -362,19 +362,19 @@ err:
             If Len(sAction) Then
                 xChild = New dbPacket("Action")
                 If InStr(sAction, ",") > 0 Then
-                    sIncoming = Mid(sAction, InStr(sAction, ",") + 1)
+                    sCommand = Mid(sAction, InStr(sAction, ",") + 1)
                     sAction = Left(sAction, InStr(sAction, ",") - 1)
                     ' For example, "Consult,MakeCall(Consult)" with Id "abc" gives Text "Consult"
                     ' and Action "MakeCall(Consult,ConnectionId=abc)".
-                    sIncoming = Replace(sIncoming, ")", ",ConnectionId=" & sId & sOptions & ")")
+                    sCommand = Replace(sCommand, ")", ",ConnectionId=" & sId & sOptions & ")")
                 Else
                     ' Spaces are stripped, so "Make call" becomes "Makecall(,ConnectionId=abc)",
                     ' followed by ",HeldConnectionId=..." when a call is held.
-                    sIncoming = Replace(sAction, " ", "") & "(,ConnectionId=" & sId & sOptions & ")"
+                    sCommand = Replace(sAction, " ", "") & "(,ConnectionId=" & sId & sOptions & ")"
                 End If
                 xChild.Value("Text") = sAction
                 xChild.Value("Picture") = Proper(sAction, False) & "16"
-                xChild.Value("Action") = sIncoming
+                xChild.Value("Action") = sCommand
                 xActions.Append(xChild)
             End If
         Next

@@ -426,15 +426,15 @@ ErrHandler:
             Else
                 ' With no database anywhere, the empty template embedded as the "ContactCache"
                 ' resource is written out.
-                Dim writeVersionSequence As System.IO.FileStream
+                Dim oStream As System.IO.FileStream
                 Dim binResource() As Byte = UCClientUI.Resources.GetFile("ContactCache")
                 ' MkDir fails when the folder already exists, and that failure is ignored.
                 On Error Resume Next
                 MkDir(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\" & sDirectoryName)
                 On Error GoTo ErrHandler
-                writeVersionSequence = New System.IO.FileStream(CallHistoryFile, IO.FileMode.Create)
-                writeVersionSequence.Write(binResource, 0, binResource.Length)
-                writeVersionSequence.Close()
+                oStream = New System.IO.FileStream(CallHistoryFile, IO.FileMode.Create)
+                oStream.Write(binResource, 0, binResource.Length)
+                oStream.Close()
                 If Environment.Is64BitProcess Then
                     gContactCache = New OleDbConnection("Provider=Microsoft.Ace.Oledb.12.0;Data source=" & CallHistoryFile)
                     gContactCache.Open()

@@ -183,36 +183,36 @@ ErrHandler:
 			Return CloudDoAction(sAction, sContactId, xValues)
 		End If
 
-		Dim ThisForm2 As New frmContact
-		ThisForm2.m_Translate = m_Translate
+		Dim ThisForm As New frmContact
+		ThisForm.m_Translate = m_Translate
 		' Actions are matched case-insensitively.
 		Select Case UCase(sAction)
 			Case "SHOWCONTACT"
 				If Len(sContactId) = 0 Then Return New dbResult("FAILURE", "MISSINGPARAMETER")
-				ThisForm2.m_device = Me
-				ThisForm2.Id = sContactId
-				ThisForm2.Packet = xValues
+				ThisForm.m_device = Me
+				ThisForm.Id = sContactId
+				ThisForm.Packet = xValues
 			Case "CREATECONTACT"
-				ThisForm2.Packet = xValues
+				ThisForm.Packet = xValues
 				If Not xValues Is Nothing Then
 					'' A chance to clean the number.
-					ThisForm2.Packet.Value("Telephone\Phone1") = xValues.Value("DisplayTel", xValues.Value("Tel"))
+					ThisForm.Packet.Value("Telephone\Phone1") = xValues.Value("DisplayTel", xValues.Value("Tel"))
 
 					' The town is filled in only when the number's area is geographic.
 					If IsFalse(xValues.Value("Location\Area\NonGeographic")) Then
-						ThisForm2.Packet.Value("Address\Main\Town") = xValues.Value("Location\Area\Name", xValues.Value("Town"))
+						ThisForm.Packet.Value("Address\Main\Town") = xValues.Value("Location\Area\Name", xValues.Value("Town"))
 					End If
 				End If
-				ThisForm2.m_device = Me
+				ThisForm.m_device = Me
 			Case Else
 				Return New dbResult("FAILURE", "COMMANDNOTSUPPORTED")
 		End Select
 		' Setting TopMost on and then off brings the form in front of other windows without
 		' keeping it on top.
-		ThisForm2.Show()
-		ThisForm2.TopMost = True
-		ThisForm2.TopMost = False
-		ThisForm2.BringToFront()
+		ThisForm.Show()
+		ThisForm.TopMost = True
+		ThisForm.TopMost = False
+		ThisForm.BringToFront()
 
 Done:
 		Return New dbResult("SUCCESS")
@@ -263,7 +263,7 @@ ErrHandler:
 		''
 		Dim bSearchOkay As Boolean
 
-		For Each sContact As dbPacket In m_Contacts.SubPackets
+		For Each xContact As dbPacket In m_Contacts.SubPackets
 			' An empty Who, Where or What gives an empty word, and InStr finds an empty string in
 			' any text. With no words given, every contact passes this test.
 			Dim WordsInSearch() As String = sWhoWhereWhat.Split(",")
@@ -274,7 +274,7 @@ ErrHandler:
 
 				' Every word must appear, in any case, in the contact's words or its telephone
 				' list. One miss drops the contact.
-				If InStr(sContact.Value("WordSearch") & "," & sContact.Value("TelSearch"), sWord, vbTextCompare) = 0 Then
+				If InStr(xContact.Value("WordSearch") & "," & xContact.Value("TelSearch"), sWord, vbTextCompare) = 0 Then
 					bSearchOkay = False
 					Exit For
 
@@ -286,12 +286,12 @@ ErrHandler:
 			End If
 			' TelSearch is stored as digits wrapped in commas, so adding commas here matches only
 			' a whole number. For example, ",0123,456," matches "456" but not "45".
-			If Len(sTel) > 0 AndAlso InStr(sContact.Value("TelSearch"), "," & sTel & ",", vbTextCompare) = 0 Then Continue For
-			ThisDetails = sContact.Clone("")
+			If Len(sTel) > 0 AndAlso InStr(xContact.Value("TelSearch"), "," & sTel & ",", vbTextCompare) = 0 Then Continue For
+			ThisDetails = xContact.Clone("")
 			ThisDetails.Value("ShowText") = QT("Show contact", False)
 			ThisDetails.Value("DisplayName") = GetDisplayName(ThisDetails)
 			ThisEntities.Append(ThisDetails)
-		Next sContact
+		Next xContact
 
 		' A search that matches nothing returns NODATA rather than an empty success.
 		If ThisEntities.Count = 0 Then
@@ -334,17 +334,17 @@ ErrHandler:
 		Dim sPhone As String
 		On Error GoTo ErrHandler
 
-		Dim ThisForm2 As New frmCloudContact
-		ThisForm2.m_Translate = m_Translate
+		Dim ThisForm As New frmCloudContact
+		ThisForm.m_Translate = m_Translate
 		Select Case UCase(sAction)
 			Case "SHOWCONTACT"
 				If Len(sContactId) = 0 Then Return New dbResult("FAILURE", "MISSINGPARAMETER")
-				ThisForm2.m_device = Me
-				ThisForm2.Id = sContactId
-				ThisForm2.Packet = xValues
+				ThisForm.m_device = Me
+				ThisForm.Id = sContactId
+				ThisForm.Packet = xValues
 			Case "CREATECONTACT"
-				ThisForm2.m_device = Me
-				ThisForm2.Packet = New dbPacket
+				ThisForm.m_device = Me
+				ThisForm.Packet = New dbPacket
 				If Not xValues Is Nothing Then
 					sPhone = Trim(xValues.Value("DisplayTel"))
 					' A display number that holds "+" or is empty is replaced by the raw Tel
@@ -352,19 +352,19 @@ ErrHandler:
 					If InStr(sPhone, "+") > 0 Or Len(sPhone) = 0 Then
 						sPhone = xValues.Value("Tel")
 					End If
-					ThisForm2.Packet.Value("Telephone\Phone1") = sPhone
+					ThisForm.Packet.Value("Telephone\Phone1") = sPhone
 					If IsFalse(xValues.Value("Location\Area\NonGeographic")) Then
-						ThisForm2.Packet.Value("Address\Main\Town") = xValues.Value("Location\Area\Name")
+						ThisForm.Packet.Value("Address\Main\Town") = xValues.Value("Location\Area\Name")
 					End If
 				End If
 			Case Else
 				' Actions not handled here go to DoAction1Custom.
 				Return DoAction1Custom(sAction, sContactId, xValues)
 		End Select
-		ThisForm2.Show()
-		ThisForm2.TopMost = True
-		ThisForm2.TopMost = False
-		ThisForm2.BringToFront()
+		ThisForm.Show()
+		ThisForm.TopMost = True
+		ThisForm.TopMost = False
+		ThisForm.BringToFront()
 		Return New dbResult("SUCCESS")
 ErrHandler:
 		DealError(Err.Description & " @ CloudDoAction")

@@ -61,18 +61,18 @@ Partial Public Class Device
                         Dim sValue As String
                         sValue = m_Equipment.GetProperty("LocationNumber")
 
-                        Dim packet1 As dbPacket
-                        packet1 = Areas.GetLocationFromTel(sValue)
+                        Dim xLocation As dbPacket
+                        xLocation = Areas.GetLocationFromTel(sValue)
 
                         If (m_DeviceLocation) Then
-                            m_LocationId = packet1.Value("Area\Id", 0)
+                            m_LocationId = xLocation.Value("Area\Id", 0)
 
                             ' Area Id 0 means the number matched no known area; the packet is
                             ' stored as "Loc0" and the raw number is used for display.
                             If (m_LocationId = 0) Then
-                                Areas.gLocations.SubPacket("Loc0", True) = packet1
+                                Areas.gLocations.SubPacket("Loc0", True) = xLocation
 
-                                packet1.Value("DisplayTel") = sValue
+                                xLocation.Value("DisplayTel") = sValue
 
                             Else
                                 ' The area is registered before GetLocation is asked for the same
@@ -82,25 +82,25 @@ Partial Public Class Device
                                 Dim packet2 As dbPacket
                                 packet2 = Areas.GetLocation(sValue, m_LocationId)
 
-                                packet1.Value("DisplayTel") = packet2.Value("DisplayTel")
+                                xLocation.Value("DisplayTel") = packet2.Value("DisplayTel")
 
                             End If
 
-                            m_Location = packet1
-                            m_CountryCode = packet1.Value("Country\Code")
-                            m_AreaCode = packet1.Value("LocationArea")
-                            m_InternationalAccess = packet1.Value("Country\InternationalAccess", "")
-                            m_StdAccess = packet1.Value("Country\StdAccess", "")
-                            m_DialingRule = packet1.Value("Area\DialingRule", "")
-                            m_OverlayCode = packet1.Value("Area\OverlayCode", "")
-                            m_LocalAreas = packet1.Value("Area\LocalAreas", "")
+                            m_Location = xLocation
+                            m_CountryCode = xLocation.Value("Country\Code")
+                            m_AreaCode = xLocation.Value("LocationArea")
+                            m_InternationalAccess = xLocation.Value("Country\InternationalAccess", "")
+                            m_StdAccess = xLocation.Value("Country\StdAccess", "")
+                            m_DialingRule = xLocation.Value("Area\DialingRule", "")
+                            m_OverlayCode = xLocation.Value("Area\OverlayCode", "")
+                            m_LocalAreas = xLocation.Value("Area\LocalAreas", "")
 
                             m_Equipment.SetProperty("International", m_InternationalAccess)
                             m_Equipment.SetProperty("Std", m_StdAccess)
                             m_Equipment.SetProperty("Country", m_CountryCode)
                             m_Equipment.SetProperty("Area", m_AreaCode)
 
-                            AppendLog(QT("Number:") & " " & packet1.Value("DisplayTel"))
+                            AppendLog(QT("Number:") & " " & xLocation.Value("DisplayTel"))
                         End If
 
                         ' This reads m_Location whether or not the block above ran.
@@ -313,7 +313,7 @@ Skip:
                         Dim vShortName As String = Packet.Value("Device")
                         ' "+" is replaced for directory keys, e.g. "+4420" is stored under
                         ' "Dev_4420". Updates for "%" are ignored.
-                        Dim vName As String = Replace(vShortName, "+", "_")
+                        Dim sId As String = Replace(vShortName, "+", "_")
 
                         If vShortName <> "%" Then
                             ' Update Packet level
@@ -336,21 +336,21 @@ Skip:
                             ' "$OCI" state is not stored in the directory, but its peer event is
                             ' still posted.
                             If Packet.HasValue("State") And vShortName <> "$OCI" Then
-                                m_Directory.Value(String.Concat("Dev", vName, "\State")) = Packet.Value("State")
+                                m_Directory.Value(String.Concat("Dev", sId, "\State")) = Packet.Value("State")
                             End If
-                            PostPeerEvent("Dev" & vName, vShortName, Packet.Value("Name"), Packet.Value("State"), Packet)
+                            PostPeerEvent("Dev" & sId, vShortName, Packet.Value("Name"), Packet.Value("State"), Packet)
 
                             If Packet.HasValue("DndState") Then
-                                m_Directory.Value(String.Concat("Dev", vName, "\DndState")) = Packet.Value("DndState")
+                                m_Directory.Value(String.Concat("Dev", sId, "\DndState")) = Packet.Value("DndState")
                             End If
                             If Packet.HasValue("ForwardState") Then
-                                m_Directory.Value(String.Concat("Dev", vName, "\ForwardState")) = Packet.Value("ForwardState")
+                                m_Directory.Value(String.Concat("Dev", sId, "\ForwardState")) = Packet.Value("ForwardState")
                             End If
                             If Packet.HasValue("MessageState") Then
-                                m_Directory.Value(String.Concat("Dev", vName, "\MessageState")) = Packet.Value("MessageState")
+                                m_Directory.Value(String.Concat("Dev", sId, "\MessageState")) = Packet.Value("MessageState")
                             End If
                             If Packet.HasValue("ContactState") Then
-                                m_Directory.Value(String.Concat("Dev", vName, "\ContactState")) = Packet.Value("ContactState")
+                                m_Directory.Value(String.Concat("Dev", sId, "\ContactState")) = Packet.Value("ContactState")
                             End If
 
                         End If

@@ -320,12 +320,12 @@ Cont:
 Body:
 
         If Not m_Equipment Is Nothing Then
-            Dim arribParts() As String = m_PeerMonitors.Split(",")
-            For Each subPart As String In arribParts
-                If Len(subPart) = 0 Then
+            Dim aMonitors() As String = m_PeerMonitors.Split(",")
+            For Each sPeer As String In aMonitors
+                If Len(sPeer) = 0 Then
                     Continue For
                 Else
-                    m_Equipment.Unmonitor(subPart, "")
+                    m_Equipment.Unmonitor(sPeer, "")
                 End If
             Next
 

@@ -209,16 +209,16 @@ done:
             Areas.AddLocation(CInt(m_LocationId))
 
             m_TrunkAccess = m_Config.Value("TrunkAccess")
-            Dim p2 As dbPacket
-            p2 = Areas.gLocations.SubPacket("Loc" & (m_LocationId), False)
-            m_CountryCode = m_Config.Value("LocationCountry", p2.Value("Country\Code"))
-            m_AreaCode = m_Config.Value("LocationArea", p2.Value("LocationArea"))
-            m_Location = p2.Clone("Location")
-            m_InternationalAccess = p2.Value("Country\InternationalAccess", "")
-            m_StdAccess = p2.Value("Country\StdAccess", "")
-            m_DialingRule = p2.Value("Area\DialingRule", "")
-            m_OverlayCode = p2.Value("Area\OverlayCode", "")
-            m_LocalAreas = p2.Value("Area\LocalAreas", "")
+            Dim xLocation As dbPacket
+            xLocation = Areas.gLocations.SubPacket("Loc" & (m_LocationId), False)
+            m_CountryCode = m_Config.Value("LocationCountry", xLocation.Value("Country\Code"))
+            m_AreaCode = m_Config.Value("LocationArea", xLocation.Value("LocationArea"))
+            m_Location = xLocation.Clone("Location")
+            m_InternationalAccess = xLocation.Value("Country\InternationalAccess", "")
+            m_StdAccess = xLocation.Value("Country\StdAccess", "")
+            m_DialingRule = xLocation.Value("Area\DialingRule", "")
+            m_OverlayCode = xLocation.Value("Area\OverlayCode", "")
+            m_LocalAreas = xLocation.Value("Area\LocalAreas", "")
         End If
         If m_Device = "%" Then
         Else

@@ -228,65 +228,65 @@ Partial Public Class Device
             Case "COUNTRIES"
                 Dim pM As New UCClient.dbPacket("Countries")
                 Dim sLocDirectory As String = My.Application.Info.DirectoryPath & "\"
-                Dim m_LocConn As New System.Data.OleDb.OleDbConnection
+                Dim oConn As New System.Data.OleDb.OleDbConnection
 
                 ' The Jet provider only loads in 32-bit processes, so 64-bit processes use ACE.
                 ' Mode=Read opens Areas.lib read-only.
                 If Environment.Is64BitProcess Then
-                    m_LocConn.ConnectionString = "Provider=Microsoft.Ace.Oledb.12.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
+                    oConn.ConnectionString = "Provider=Microsoft.Ace.Oledb.12.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
                 Else
-                    m_LocConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
+                    oConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
                 End If
-                m_LocConn.Open()
+                oConn.Open()
 
-                Dim gListCMD As System.Data.OleDb.OleDbCommand = New System.Data.OleDb.OleDbCommand("SELECT * FROM Country order by name", m_LocConn)
-                Dim gListRD As System.Data.OleDb.OleDbDataReader = gListCMD.ExecuteReader
-                If gListRD IsNot Nothing Then
-                    While gListRD.Read()
+                Dim xCommand As System.Data.OleDb.OleDbCommand = New System.Data.OleDb.OleDbCommand("SELECT * FROM Country order by name", oConn)
+                Dim xReader As System.Data.OleDb.OleDbDataReader = xCommand.ExecuteReader
+                If xReader IsNot Nothing Then
+                    While xReader.Read()
                         Dim p As New dbPacket
-                        p.Value("Id") = gListRD("Id")
+                        p.Value("Id") = xReader("Id")
                         ' Entries are listed as "Code - Name", e.g. Code "44" and Name "Spain"
                         ' give "44 - Spain".
-                        p.Value("Name") = gListRD("Code") & " - " & gListRD("Name")
+                        p.Value("Name") = xReader("Code") & " - " & xReader("Name")
                         pM.Append(p)
                     End While
                 Else
                     PostEventError("Areas.lib not available")
                 End If
-                m_LocConn.Close()
+                oConn.Close()
                 Return pM
 
             Case "AREAS"
                 Dim pM As New UCClient.dbPacket("Areas")
                 Dim sLocDirectory As String = My.Application.Info.DirectoryPath & "\"
-                Dim m_LocConn As New System.Data.OleDb.OleDbConnection
+                Dim oConn As New System.Data.OleDb.OleDbConnection
                 ' Val reads the leading digits of the argument, e.g. "AREAS:44" gives 44. A
                 ' missing or non-numeric argument gives 0.
                 Dim nCountry As Int32 = Val(Mid(sProperty, InStr(sProperty & ":", ":") + 1))
 
                 If Environment.Is64BitProcess Then
-                    m_LocConn.ConnectionString = "Provider=Microsoft.Ace.Oledb.12.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
+                    oConn.ConnectionString = "Provider=Microsoft.Ace.Oledb.12.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
                 Else
-                    m_LocConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
+                    oConn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Mode=Read;Data source=" & sLocDirectory & "Areas.lib"
                 End If
-                m_LocConn.Open()
+                oConn.Open()
 
                 ' OLE DB binds "?" by position, so the parameter name given below is not used for
                 ' matching. Non-geographic areas are left out.
-                Dim gListCMD As System.Data.OleDb.OleDbCommand = New System.Data.OleDb.OleDbCommand("SELECT Area.* FROM Area inner join Country on Area.CountryId=Country.Id where Country.Id=? and not NonGeographic order by Area.Name", m_LocConn)
-                gListCMD.Parameters.AddWithValue("CountryId", nCountry)
-                Dim gListRD As System.Data.OleDb.OleDbDataReader = gListCMD.ExecuteReader
-                If gListRD IsNot Nothing Then
-                    While gListRD.Read()
+                Dim xCommand As System.Data.OleDb.OleDbCommand = New System.Data.OleDb.OleDbCommand("SELECT Area.* FROM Area inner join Country on Area.CountryId=Country.Id where Country.Id=? and not NonGeographic order by Area.Name", oConn)
+                xCommand.Parameters.AddWithValue("CountryId", nCountry)
+                Dim xReader As System.Data.OleDb.OleDbDataReader = xCommand.ExecuteReader
+                If xReader IsNot Nothing Then
+                    While xReader.Read()
                         Dim p As New dbPacket
-                        p.Value("Id") = gListRD("Id")
-                        p.Value("Name") = gListRD("Code") & " - " & gListRD("Name")
+                        p.Value("Id") = xReader("Id")
+                        p.Value("Name") = xReader("Code") & " - " & xReader("Name")
                         pM.Append(p)
                     End While
                 Else
                     PostEventError("Areas.lib not available")
                 End If
-                m_LocConn.Close()
+                oConn.Close()
                 Return pM
 
             Case "ACDGROUPS"

@@ -9,14 +9,14 @@ Partial Public Class Device
   Implements IDevice, IDeviceAll
 
   Public Function ValidateDestination(sDestination As String, bStyleOnly As Boolean) As ValidationResult
-    On Error GoTo eh
+    On Error GoTo ErrorHandler
     ' The handler sits above the body, so this jump skips it; after an error it logs and Resume
     ' Next continues with the following statement.
-    GoTo penetrate
-eh:
+    GoTo Body
+ErrorHandler:
     DealError(Err.Description & "  @  basDevice.ValidateDestination")
     Resume Next
-penetrate:
+Body:
     If bStyleOnly Then
       If Len(sDestination) = 0 Then
         ValidateDestination = ValidationResult.eEmpty
@@ -47,12 +47,12 @@ penetrate:
   ''' <param name="sDest">The s dest.</param>
   ''' <returns></returns>
   Public Overloads Function SendCommand(sDevice As String, sCommand As String, sConnId As String, sConsultId As String, sDest As String) As UCClient.dbResult Implements IDeviceAll.SendCommand
-    On Error GoTo eh
-    GoTo penetrate
-eh:
+    On Error GoTo ErrorHandler
+    GoTo Body
+ErrorHandler:
     DealError(Err.Description & "  @  SendCommand")
     Resume Next
-penetrate:
+Body:
     Dim oPacket As UCClient.dbPacket = New UCClient.dbPacket("Packet")
     oPacket.Value("Device", Nothing) = sDevice
     oPacket.Value("Command", Nothing) = sCommand

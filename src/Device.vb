@@ -181,12 +181,12 @@ Partial Public Class Device
         ' Any runtime error in this method is passed to DealError, and execution resumes at the
         ' next statement rather than leaving the method. The same pattern is used throughout this
         ' class.
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ GetConnection")
         Resume Next
-L1:
+Body:
         ' "*" is treated like an empty id, meaning "any connection whose state is listed in
         ' State".
         If ConnectionId = "*" Then ConnectionId = ""
@@ -236,12 +236,12 @@ L1:
     End Function
 
     Public Function GetConnectionFromHostId(ByVal HostId As String) As Connection Implements IDevice.GetConnectionFromHostId
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ GetConnectionFromHostId")
         Resume Next
-L1:
+Body:
         SyncLock Connections.SyncRoot
             For Each oConnection As Connection In Connections
                 ' Only the first connection whose HostId equals the argument is used.
@@ -271,12 +271,12 @@ L1:
     End Property
 
     Friend Function InitializeBase(Config As dbPacket) As dbResult Implements IDeviceAll.InitializeBase
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ InitializeBase")
         Resume Next
-L1:
+Body:
         ' An equal configuration returns at once. m_ConfigChanged and m_Id are then left
         ' untouched.
         If Not m_Config Is Nothing AndAlso m_Config.Equals(Config) Then
@@ -302,12 +302,12 @@ L1:
     ''' </summary>
     Public Function GetConnection(ByRef iIndex As Integer) As Connection
         Dim iCount As Integer
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ GetConnection (Index)")
         Resume Next
-L1:
+Body:
         SyncLock Connections.SyncRoot
             For Each oConnection As Connection In Connections
                 If Not oConnection Is Nothing AndAlso Len(oConnection.Id) > 0 Then
@@ -325,12 +325,12 @@ L1:
 
     Public ReadOnly Property ConnectionsCount As Integer Implements IDeviceAll.ConnectionsCount
         Get
-            On Error GoTo L0
-            GoTo L1
-L0:
+            On Error GoTo ErrorHandler
+            GoTo Body
+ErrorHandler:
             DealError(Err.Description & " @ ConnectionsCount")
             Resume Next
-L1:
+Body:
             Dim i As Integer = 0
             SyncLock Connections.SyncRoot
                 For Each oConnection As Connection In Connections
@@ -344,12 +344,12 @@ L1:
     End Property
     Default Public ReadOnly Property ConnectionIndex(ByVal sId As String) As Integer Implements IDeviceAll.ConnectionIndex
         Get
-            On Error GoTo L0
-            GoTo L1
-L0:
+            On Error GoTo ErrorHandler
+            GoTo Body
+ErrorHandler:
             DealError(Err.Description & " @ ConnectionIndex")
             Resume Next
-L1:
+Body:
             Dim iCount As Integer = 0
             SyncLock Connections.SyncRoot
                 For Each oConnection As Connection In Connections
@@ -368,12 +368,12 @@ L1:
         End Get
     End Property
     Private Sub PostPrivateEvent(sEvent As String, Optional Vars As dbPacket = Nothing)
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ PostPrivateEvent")
         Resume Next
-L1:
+Body:
         If Vars Is Nothing Then Vars = New dbPacket("Packet")
         ' EventNo runs from 1 to 100000 and then wraps back to 1. All Post methods share the
         ' counter, so numbers are unique only within one cycle.
@@ -390,12 +390,12 @@ L1:
         RaiseDeviceEvent(Vars)
     End Sub
     Friend Sub PostEvent(sEvent As String, Optional Vars As dbPacket = Nothing)
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ PostEvent")
         Resume Next
-L1:
+Body:
         If Vars Is Nothing Then Vars = New dbPacket
         EventNo = IIf(EventNo = 100000, 1, EventNo + 1)
         Vars.Value("EventNo") = EventNo
@@ -406,12 +406,12 @@ L1:
         RaiseDeviceEvent(Vars)
     End Sub
     Friend Sub PostEventError(sError As String)
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ PostEventError")
         Resume Next
-L1:
+Body:
         Dim vars As New dbPacket
         sError = QT(sError, , ApplicationName)
         AppendLog(QT("Error:") & " " & sError)
@@ -426,12 +426,12 @@ L1:
     End Sub
 
     Friend Sub PostEventInfo(sInfo As String)
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ PostEventInfo")
         Resume Next
-L1:
+Body:
         Dim vars As New dbPacket
         AppendLog(QT("Information:") & " " & sInfo)
         EventNo = IIf(EventNo = 100000, 1, EventNo + 1)
@@ -445,12 +445,12 @@ L1:
     End Sub
 
     Protected Sub PostStateEvent(sDeviceState As String, Optional sAvailability As String = "")
-        On Error GoTo L0
-        GoTo L1
-L0:
+        On Error GoTo ErrorHandler
+        GoTo Body
+ErrorHandler:
         DealError(Err.Description & " @ PostStateEvent")
         Resume Next
-L1:
+Body:
         ' The state is stored upper-cased, so repeating the current state in any letter case posts
         ' nothing and leaves the availability unchanged.
         If m_State = UCase(sDeviceState) Then Exit Sub

@@ -7,10 +7,10 @@ Public Class frmCloudContact
     Public m_device As Device
     Friend m_Translate As Translation = Nothing
 
-    Private Sub frmContact_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmCloudContact_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' On an error, DealError reports it and Resume Next carries on, so the remaining fields
         ' are still filled.
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Icon = Icon.FromHandle(My.Resources.Contact3.GetHicon)
         btnDial1.Image = My.Resources.MakeCall3
         btnDial2.Image = My.Resources.MakeCall3
@@ -93,13 +93,13 @@ Public Class frmCloudContact
         txtEmail.Text = Packet.Value("Email")
         txtNotes.Text = Packet.Value("Notes")
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.Load")
         Resume Next
     End Sub
 
     Private Sub btnDial_Click(sender As System.Object, e As System.EventArgs) Handles btnDial1.Click, btnDial2.Click, btnDial3.Click, Button2.Click, Button3.Click, Button4.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim strNumber As String
         strNumber = ""
         ' Only the three btnDial names map to a number. Any other sender leaves the number empty,
@@ -141,13 +141,13 @@ L0:
                 objTel.MakeCall(strNumber, "")
         End Select
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.btnDial1_Click")
         Resume Next
     End Sub
 
     Private Sub inpType_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles inpType.SelectedIndexChanged
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Select Case UCase(CType(inpType.SelectedItem, dbPacket).Id)
             Case "COMPANY"
                 pnlName.Visible = False
@@ -166,22 +166,22 @@ L0:
                 pnlWeb.Visible = False
         End Select
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.inpType_SelectedIndexChanged")
         Resume Next
     End Sub
 
     Private Sub btnCancel_Click(sender As Object, e As System.EventArgs) Handles btnCancel.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Me.Close()
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.btnCancel_Click")
         Resume Next
     End Sub
 
     Private Sub btnSave_Click(sender As System.Object, e As System.EventArgs) Handles btnSave.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         ' A Tag of "Close" makes Save only close the form, without writing anything.
         If btnSave.Tag = "Close" Then
             Me.Close()
@@ -217,26 +217,26 @@ L0:
             MsgBox(m_device.QT("Could not save contact") + ": " + vbCrLf + res.ErrorText, MsgBoxStyle.Exclamation, m_device.QT("Contact"))
         End If
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.btnSave_Click")
         Resume Next
     End Sub
 
     Private Sub btnDelete_Click(sender As System.Object, e As System.EventArgs) Handles btnDelete.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         ' DefaultButton2 makes No the default answer.
         If MsgBox(m_device.QT("Are you sure you want to delete?"), MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2 Or MsgBoxStyle.YesNo, m_device.QT("Contact")) = MsgBoxResult.Yes Then
             m_device.Delete("Contact", Id)
             Me.Close()
         End If
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.btnDelete_Click")
         Resume Next
     End Sub
 
     Private Sub btnWeb_Click(sender As System.Object, e As System.EventArgs) Handles btnWeb.Click, btnEmail.Click, btnZip.Click, Button6.Click, Button5.Click
-        On Error GoTo L0
+        On Error GoTo ErrorHandler
         Dim str As String = ""
         Select Case UCase(sender.name)
             Case "BTNWEB"
@@ -278,7 +278,7 @@ L0:
             Process.Start(str)
         End If
         Exit Sub
-L0:
+ErrorHandler:
         DealError(Err.Description & "  @  frmCloudContact.btnWeb_Click")
         Resume Next
     End Sub

@@ -163,7 +163,7 @@ Err_:
         If bBusy Then Exit Sub
         bBusy = True
 
-        Dim iTemp As Boolean = False
+        Dim bCurrentChecked As Boolean = False
 
         If grdOutgoing.CurrentCell Is Nothing = False Then
             ' Exactly one row is left checked. If the current row is checked, it keeps the check
@@ -174,13 +174,13 @@ Err_:
                     If grdOutgoing.CurrentCell.RowIndex <> i Then
                         grdOutgoing.Rows(i).Cells(0).Value = False
                     Else
-                        iTemp = True
+                        bCurrentChecked = True
                     End If
                 End If
             Next
         End If
 
-        If iTemp = False Then
+        If bCurrentChecked = False Then
             ' If no row stays checked, row 0 becomes the default. This assumes the grid has at
             ' least one row.
             grdOutgoing.Rows(0).Cells(0).Value = True
