@@ -10,8 +10,6 @@ Public Class ConfigControl3
 
     Public Function GetValues() As dbPacket
         On Error GoTo L_Error
-        Dim sEquipment As String = UCase(m_Config("Equipment"))
-        m_Config = m_Config
         m_Config("Device", True) = Trim(txtDevice.Text)
         m_Config("Equipment") = "equDemo"
         If locCountry.SelectedItem IsNot Nothing Then

@@ -125,7 +125,7 @@ Partial Public Class Device
                         Connections(i).SubPacket("Call", False).Remove("CallerContact")
                         Select Case Vars.Value("Call\CallerContact\ClassType").ToString
                             Case "CI", "CU"
-                                If CInt(Len(m_MinSearchLen)) > 0 Then
+                                If Len(m_MinSearchLen) > 0 Then
                                 End If
                         End Select
                     End If
@@ -143,7 +143,7 @@ Partial Public Class Device
                             Connections(i).SubPacket("Call", False).Remove("CalledContact")
                             Select Case Vars.Value("Call\CalledContact\ClassType").ToString
                                 Case "CI", "CU"
-                                    If CInt(Len(m_MinSearchLen)) > 0 Then
+                                    If Len(m_MinSearchLen) > 0 Then
                                     End If
                             End Select
                         End If

@@ -79,10 +79,7 @@ Partial Public Class Device
                                 ' id.
                                 Areas.AddLocation(m_LocationId)
 
-                                Dim packet2 As dbPacket
-                                packet2 = Areas.GetLocation(sValue, m_LocationId)
-
-                                xLocation.Value("DisplayTel") = packet2.Value("DisplayTel")
+                                xLocation.Value("DisplayTel") = Areas.GetLocation(sValue, m_LocationId).Value("DisplayTel")
 
                             End If
 

@@ -336,7 +336,7 @@ Body:
         End If
 
         If Not m_DirTimer Is Nothing Then
-            m_DirTimer.Change(-1, -1)
+            m_DirTimer.Change(Timeout.Infinite, Timeout.Infinite)
         End If
         m_DirTimer = Nothing
         m_Equipment = Nothing

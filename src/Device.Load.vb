@@ -18,11 +18,10 @@ failed:
         PostEventError("Error: " & m_Error)
         Resume Next
 done:
-        Dim o As New dbResult("SUCCESS")
         ' An already loaded device with unchanged settings is returned as is, without
         ' reconnecting.
         If m_ConfigChanged = False And m_Ready = True Then
-            Return o
+            Return New dbResult("SUCCESS")
         End If
         If m_Ready = True Then
             Unload()

@@ -36,8 +36,7 @@ Partial Public Class Device
                 Return m_Config
 
             Case "SETTINGS"
-                Dim p As New dbPacket("Settings")
-                Return p
+                Return New dbPacket("Settings")
 
             Case "LOCALINFORMATION"
                 Dim p As dbPacket = m_Location
@@ -45,13 +44,10 @@ Partial Public Class Device
                 Return p
 
             Case "AREA"
-                Dim pr As String = Mid$(sProperty, InStr(sProperty & ":", ":") + 1)
-                Dim p As dbPacket = Areas.GetLocation(pr, m_LocationId, False)
-                Return p
+                Return Areas.GetLocation(Mid$(sProperty, InStr(sProperty & ":", ":") + 1), m_LocationId, False)
 
             Case "FEATURES"
-                Dim p As dbPacket = New dbPacket("Features")
-                Return p
+                Return New dbPacket("Features")
 
             Case "CAPABILITIES"
                 If m_Equipment Is Nothing Then
@@ -315,8 +311,6 @@ Partial Public Class Device
             Case "DEVICE"
                 Return QT("Deskphone", False, "", "")
 
-            Case Else
-                sProperty = sProperty
         End Select
         Exit Function
 
@@ -369,8 +363,6 @@ Err_:
             Case "TELEPHONYDEVICE"
                 m_DevTelephony = DirectCast(value, UCClient.Interfaces.IDeviceTelephony)
 
-            Case Else
-                sProperty = sProperty
         End Select
         Exit Sub
 

@@ -336,12 +336,9 @@ LocalError:
     ''' </summary>
     Public Function GetResponse(wreq As HttpWebRequest) As HttpWebResponse
         Try
-            Dim wresp As HttpWebResponse
-            wresp = wreq.GetResponse
-            Return wresp
+            Return wreq.GetResponse
         Catch ex As System.Net.WebException
-            Dim eResp As System.Net.HttpWebResponse = ex.Response
-            Return eResp
+            Return ex.Response
         Catch ex As Exception
             Return Nothing
         End Try

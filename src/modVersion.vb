@@ -5,13 +5,13 @@ Public Module modVersion
     Public Const Revision As Integer = 18195
 
     Public Function GetVersion() As String
-        Return "3.0." & Minor
+        Return Major & "." & Minor
     End Function
 
     ''' <summary>
-    ''' Gives "3.0.13.18195". The "3.0" is a literal, not Major, so update both together.
+    ''' Gives "3.0.13.18195".
     ''' </summary>
     Public Function GetVersionFull() As String
-        Return "3.0." & Minor & "." & Revision
+        Return Major & "." & Minor & "." & Revision
     End Function
 End Module
