@@ -27,7 +27,7 @@ Public Class CloudTests
         Return t.Device.Save("Contact", sId, x)
     End Function
 
-    ' J13 on the cloud: two contacts saved to the server (CONTACTUPDATE), each found by word and by number,
+    ' On the cloud: two contacts saved to the server (CONTACTUPDATE), each found by word and by number,
     ' one changed and read back; the other deleted (CONTACTREMOVE names it) is found no more.
     <Test>
     Public Sub CloudContacts()
@@ -47,7 +47,7 @@ Public Class CloudTests
         Assert.AreEqual("Bob Brown", t.Found(""))
     End Sub
 
-    ' A key the server does not hold, and then a stopped server: every contact job answers a FAILURE and
+    ' A key the server does not hold, and then a stopped server: every contact request answers a FAILURE and
     ' posts nothing, and the device goes on dialling.
     <Test>
     Public Sub CloudFailures()
@@ -67,7 +67,7 @@ Public Class CloudTests
         Assert.IsTrue(t.Device.MakeCall("202").Success)
     End Sub
 
-    ' J14 on the cloud: CREATECONTACT opens frmCloudContact with the number; Save stores it at the server
+    ' On the cloud: CREATECONTACT opens frmCloudContact with the number; Save stores it at the server
     ' and closes; SHOWCONTACT shows it; Delete, once confirmed, removes it.
     <Test>
     Public Sub CloudContactScreen()

@@ -25,7 +25,7 @@ Public Class ConfigTests
         Next
     End Sub
 
-    ' J20 ConfigControl: filled from the configuration (methods from branding Equipment, areas of the saved
+    ' ConfigControl: filled from the configuration (methods from branding Equipment, areas of the saved
     ' country); a new country reloads the areas; GetValues gives back the fields, LicenseRequired from cmbmode.
     <Test>
     Public Sub ConfigControlFillsFromConfigAndGivesBackItsFields()
@@ -67,7 +67,7 @@ Public Class ConfigTests
         End Using
     End Sub
 
-    ' J20 ConfigControl2: servers from the branding EWS/XSI lists, the forgotten-password link, countries of
+    ' ConfigControl2: servers from the branding EWS/XSI lists, the forgotten-password link, countries of
     ' branding Country; GetValues gives Ip/Xsi/XsiPort with the user's EWS-<domain>, and the LAB- ones for a LAB: user.
     ' Filling it leaves a password failure marked; the CTI-TLS method stores the username as User.
     <Test>
@@ -109,7 +109,7 @@ Public Class ConfigTests
         End Try
     End Sub
 
-    ' J20 ConfigControl3 (demo): filled from the configuration; GetValues forces Equipment=equDemo, and a
+    ' ConfigControl3 (demo): filled from the configuration; GetValues forces Equipment=equDemo, and a
     ' device made from what it gives loads and gets READY.
     <Test>
     Public Sub ConfigControl3GivesADemoConfigurationThatLoads()
@@ -130,7 +130,7 @@ Public Class ConfigTests
         t2.Device.Unload()
     End Sub
 
-    ' J20 Configure: frmConfig opens filled; OK gives the edited configuration, Cancel the one passed in,
+    ' Configure: frmConfig opens filled; OK gives the edited configuration, Cancel the one passed in,
     ' untouched by what SetValues adds from the branding (XSIPORT).
     <Test>
     Public Sub ConfigureGivesTheEditOnOkAndTheSameConfigurationOnCancel()

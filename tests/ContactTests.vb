@@ -43,7 +43,7 @@ Public Class ContactTests
         Return r.Value("Id")
     End Function
 
-    ' J13: two contacts saved; a word and a number search each find the right one; GetContactData reads
+    ' Two contacts saved; a word and a number search each find the right one; GetContactData reads
     ' it; Delete removes it (CONTACTREMOVE names it) and no search finds it any more.
     <Test>
     Public Sub LocalContacts()
@@ -124,7 +124,7 @@ Public Class ContactTests
         Return Application.OpenForms.OfType(Of devEquipment.frmContact).Single()
     End Function
 
-    ' J14: SHOWCONTACT shows a saved contact; Dial calls its number, and while that call is up sets up a
+    ' SHOWCONTACT shows a saved contact; Dial calls its number, and while that call is up sets up a
     ' transfer to it; an edit is saved; Delete, once confirmed, removes it. CREATECONTACT prefills the number.
     <Test>
     Public Sub ContactScreen()
@@ -182,7 +182,7 @@ Public Class ContactTests
         My.Computer.Registry.CurrentUser.CreateSubKey("Software\UC").DeleteValue("Migration", False)
     End Sub
 
-    ' J15: at READY, with DeviceAb and local contacts, Yes saves each into the equipment (the company
+    ' At READY, with DeviceAb and local contacts, Yes saves each into the equipment (the company
     ' folded into the name) and leaves none in Contacts.dat; Close writes Migration 1.
     <Test>
     Public Sub MigrateContacts()

@@ -39,7 +39,7 @@ Public Class FeaturesTests
         Return String.Join(";", s.Requests().Skip(n).Select(Function(x) x.Substring(x.LastIndexOf("/") + 1)))
     End Function
 
-    ' J19b: the dialog opens with the password as stored (every request passes the server's Basic check)
+    ' The dialog opens with the password as stored (every request passes the server's Basic check)
     ' and the tabs the answers enable; for PartnerId GAMMA the Anywhere grid hides its three option columns.
     ' A forwarding, a DND, a Busy and an Unavailable change with OK is PUT (the flags as schema booleans)
     ' and reads back next time; Cancel sends nothing.
@@ -102,7 +102,7 @@ Public Class FeaturesTests
         Ctl(f, "OK").PerformClick()
     End Sub
 
-    ' J19b password change: a wrong old password shows the server's error once and keeps the stored
+    ' Password change: a wrong old password shows the server's error once and keeps the stored
     ' password; the right one changes it at the server, stores the new one as the configuration controls
     ' do and raises NewPassword; the next opening signs in with it.
     <Test>
@@ -124,7 +124,7 @@ Public Class FeaturesTests
         Assert.IsTrue(s.Requests().Skip(n).All(Function(x) x.EndsWith(" 200")))
     End Sub
 
-    ' J19c: LOCATIONCHECK runs at READY, on its own and after the dialog's OK on the Outgoing tab without an
+    ' LOCATIONCHECK runs at READY, on its own and after the dialog's OK on the Outgoing tab without an
     ' error; without the CRM licence MakeCall dials from the device's own number, choosing no identity.
     <Test>
     Public Sub LocationCheckAndOutgoingIdentity()

@@ -2,7 +2,7 @@ Imports UCClient.Interfaces
 
 <TestFixture>
 Public Class HostWiringTests
-    ' J25: what the host hands in and reads back.
+    ' What the host hands in and reads back.
     <Test>
     Public Sub PropertiesAnswerFromWhatTheHostHandedIn()
         Dim t As New TestDevice("<Equipment>equDemo</Equipment><Device>201</Device><EWS>x</EWS>", "<Text Key=""ApplicationDisplayName"">Demo</Text>")

@@ -7,7 +7,7 @@ Public Class LicenceTests
     Const sTrialKey As String = "HKEY_CURRENT_USER\Software\Classes\SetupSensor.2"
     Private ReadOnly m_Boxes As New List(Of String)
 
-    ' J2: offline, WebValidate gets no answer and Load goes on; with no serial the trial runs and READY comes.
+    ' Offline, WebValidate gets no answer and Load goes on; with no serial the trial runs and READY comes.
     <Test>
     Public Sub LoadGoesOnOfflineAndReadyComesWithTheTrial()
         Dim t As New TestDevice(sConfig, sName)
@@ -17,7 +17,7 @@ Public Class LicenceTests
         t.Device.Unload()
     End Sub
 
-    ' J2 at READY: a trial started 31 days ago gives NOLICENSE, no READY, and the equipment is disconnected.
+    ' At READY: a trial started 31 days ago gives NOLICENSE, no READY, and the equipment is disconnected.
     <Test>
     Public Sub ExpiredTrialGivesNoLicenceAndDisconnects()
         Dim sOld As String = My.Computer.Registry.GetValue(sTrialKey, "", "")
@@ -44,7 +44,7 @@ Public Class LicenceTests
         End Try
     End Sub
 
-    ' J2 at READY with a serial: ConfigControl2 stores the branding's serial (Licensing SERVICECHECK), so
+    ' At READY with a serial: ConfigControl2 stores the branding's serial (Licensing SERVICECHECK), so
     ' ServiceCheck runs, gets no answer, NOLICENSE is posted and READY never comes. The serial goes after.
     <Test>
     Public Sub StoredSerialWithNoServiceAnswerKeepsReadyAway()
@@ -63,7 +63,7 @@ Public Class LicenceTests
         End Try
     End Sub
 
-    ' J2 in Load: the driver is created before the licence gate, so a missing one stops Load first. A driver
+    ' In Load: the driver is created before the licence gate, so a missing one stops Load first. A driver
     ' made by an earlier Load is reused, so reconfiguring to another equipment before READY (held here in the
     ' branding the CONNECTED update reads) reaches the gate: WebLicenseCheck gets no answer and Load refuses
     ' with the text naming user and application.
@@ -106,7 +106,7 @@ Public Class LicenceTests
         End Function
     End Class
 
-    ' J3: the licence panel in the host's dialog: checksum mark, Register refused, the parent's cmbmode
+    ' The licence panel in the host's dialog: checksum mark, Register refused, the parent's cmbmode
     ' filled from the licence names; with a serial stored (as ConfigControl2 stores the branding's),
     ' Release confirmed and refused.
     <Test>
@@ -156,7 +156,7 @@ Public Class LicenceTests
         End Try
     End Sub
 
-    ' J4: LICENSE answers the stored mode (Load resets it; WebValidate offline stores none); SOFTPHONELICENSE
+    ' LICENSE answers the stored mode (Load resets it; WebValidate offline stores none); SOFTPHONELICENSE
     ' answers ServiceCheck's refusal for SERVICECHECK, the equipment's for SERVICEPACK, its own otherwise.
     <Test>
     Public Sub LicenceQueriesAnswerRefusals()

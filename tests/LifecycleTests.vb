@@ -1,6 +1,6 @@
 <TestFixture>
 Public Class LifecycleTests
-    ' J1: Load connects through the equipment and READY follows; Unload disconnects, and a second Load
+    ' Load connects through the equipment and READY follows; Unload disconnects, and a second Load
     ' connects again.
     <Test>
     Public Sub LoadReachesReadyAndUnloadDisconnects()

@@ -32,7 +32,7 @@ Public Class LocationTests
                                                       End Function))
     End Function
 
-    ' J21: the countries and a country's geographic areas as "Code - Name", a number located, and the
+    ' The countries and a country's geographic areas as "Code - Name", a number located, and the
     ' location Load takes from LocationAreaId alone.
     <Test>
     Public Sub ListsLookupAndLocation()
@@ -48,7 +48,7 @@ Public Class LocationTests
         Assert.AreEqual("New York 1 212", l.Value("Area\Name") & " " & l.Value("Country\Code") & " " & l.Value("LocationArea"))
     End Sub
 
-    ' J21 rules: "+", the international and the national access code, a short local number, the
+    ' Location rules: "+", the international and the national access code, a short local number, the
     ' longest matching prefix (non-geographic too), a country with no known area; in the US (no
     ' national access code) a number already in "1" + area form, and a national number that looks
     ' like another country's.
@@ -59,7 +59,7 @@ Public Class LocationTests
         Assert.AreEqual("New York|United States", Located(Loaded("1"), "1 212 555 1234|331 234 5678"))
     End Sub
 
-    ' J22: at London (LocationAreaId only) a national and two international numbers as dialled, and
+    ' At London (LocationAreaId only) a national and two international numbers as dialled, and
     ' an empty destination, an extension and a full number told apart.
     <Test>
     Public Sub DialledFormAndDestinationKind()
@@ -70,7 +70,7 @@ Public Class LocationTests
         Assert.AreEqual(ValidationResult.eValid, d.ValidateDestination("02079460000", True))
     End Sub
 
-    ' J22 rules, London with trunk 9: "(0)" after the country code, the international access code
+    ' Dialling rules, London with trunk 9: "(0)" after the country code, the international access code
     ' typed, a trunk already typed, a number cut at "x"; extensions and star codes left alone.
     <Test>
     Public Sub TrunkAndInternationalForms()
@@ -78,7 +78,7 @@ Public Class LocationTests
                         Dialled(Loaded("20", "<TrunkAccess>9</TrunkAccess>"), "+44 (0)20 7946 0000|0044 20 7946 0000|9 020 7946 0000|020 7946 0000 x22|1234|*7202079460000"))
     End Sub
 
-    ' J22 US rules: New York dials home and overlay codes as 10 digits, others "1" + 10; Alaska (rule
+    ' US dialling rules: New York dials home and overlay codes as 10 digits, others "1" + 10; Alaska (rule
     ' "7", LocalAreas "907,2065", trunk 9) dials a local area code or number start as 7 digits and
     ' strips a typed trunk before adding it; so also when the area comes from the device's own number.
     <Test>
@@ -91,7 +91,7 @@ Public Class LocationTests
                         "206 555 1234|206 444 1234"))
     End Sub
 
-    ' J22 Russia and Italy: Moscow dials its own area as 7 digits and others with "8" (a typed "8"
+    ' Russia and Italy: Moscow dials its own area as 7 digits and others with "8" (a typed "8"
     ' before an area code starting with 8 kept once); Italy keeps the 0 of its area codes.
     <Test>
     Public Sub RussiaAndItalyRules()
@@ -100,7 +100,7 @@ Public Class LocationTests
         Assert.AreEqual("0612345678", Dialled(Loaded("50"), "+39 06 1234 5678"))
     End Sub
 
-    ' J12: a call through the equipment that lasts 2 s or more leaves a history row, a shorter one none.
+    ' A call through the equipment that lasts 2 s or more leaves a history row, a shorter one none.
     <Test>
     Public Sub LongCallKeptShortCallNot()
         Dim d As devEquipment.Device = Loaded("1")
@@ -120,7 +120,7 @@ Public Class LocationTests
         Assert.GreaterOrEqual(CInt(l(0).Value("DurationTotal")), 2)
     End Sub
 
-    ' J12 rules: kept from exactly 2 s (1 s is not), read back newest first, at most the rows asked,
+    ' Call history rules: kept from exactly 2 s (1 s is not), read back newest first, at most the rows asked,
     ' 50 rows to a page.
     <Test>
     Public Sub HistoryThresholdAndPages()

@@ -36,7 +36,7 @@ Public Class TelephonyTests
         Return String.Join(";", l.ConvertAll(Function(x) CStr(x.Value("Text"))))
     End Function
 
-    ' J5: MakeCall dials the number as ExternalNo gives it; Pickup takes the call ringing at another extension.
+    ' MakeCall dials the number as ExternalNo gives it; Pickup takes the call ringing at another extension.
     <Test>
     Public Sub MakeCallAndPickup()
         Ready()
@@ -49,7 +49,7 @@ Public Class TelephonyTests
         Assert.AreEqual("5550001", t.Device.GetConnectionFromHostId(b).Value("CallerTel"))
     End Sub
 
-    ' J6: an incoming call answered, sent digits, held, taken back and hung up (then gone: NOENTITY);
+    ' An incoming call answered, sent digits, held, taken back and hung up (then gone: NOENTITY);
     ' another deflected, ringing the monitored 203.
     <Test>
     Public Sub CallControl()
@@ -74,7 +74,7 @@ Public Class TelephonyTests
         Assert.IsTrue(t.WaitFor(Function() t.Device.GetPeer("203").Value("State") = "RINGING"))
     End Sub
 
-    ' J7: a call held while another is made, then the two transferred together; a consultation set up
+    ' A call held while another is made, then the two transferred together; a consultation set up
     ' and cancelled, from the consult leg and from the held leg's Cancel action; a blind transfer, ringing
     ' the monitored 203.
     <Test>
@@ -107,7 +107,7 @@ Public Class TelephonyTests
         Assert.IsTrue(t.WaitFor(Function() t.Device.GetPeer("203").Value("State") = "RINGING"))
     End Sub
 
-    ' J8: a consultation set up as a conference and joined.
+    ' A consultation set up as a conference and joined.
     <Test>
     Public Sub Conference()
         Ready()
@@ -120,7 +120,7 @@ Public Class TelephonyTests
         Reach(b, "CONFERENCED")
     End Sub
 
-    ' J9: the actions each connection packet carries, run back through ConnectionCommand: Hold, Make call
+    ' The actions each connection packet carries, run back through ConnectionCommand: Hold, Make call
     ' from the held call, Conference of the two, Hangup.
     <Test>
     Public Sub CallActionsRunThroughConnectionCommand()
@@ -141,7 +141,7 @@ Public Class TelephonyTests
         Reach(b, "")
     End Sub
 
-    ' J10: the connection queries, and the CONNECTIONUPDATE, CONNECTIONREMOVE and STATEUPDATE events; the
+    ' The connection queries, and the CONNECTIONUPDATE, CONNECTIONREMOVE and STATEUPDATE events; the
     ' equipment's number update for a ringing call names the caller.
     <Test>
     Public Sub ConnectionQueriesAndEvents()
@@ -170,7 +170,7 @@ Public Class TelephonyTests
         Assert.AreEqual("5559999", t.Device.GetConnectionFromHostId(c).Value("Call\CallerTel"))
     End Sub
 
-    ' J11: recording paused and resumed on a connected call; the equipment's events pass up.
+    ' Recording paused and resumed on a connected call; the equipment's events pass up.
     <Test>
     Public Sub RecordSuspendAndResume()
         Ready()
@@ -182,7 +182,7 @@ Public Class TelephonyTests
         Assert.AreEqual(a, t.LastEvent("RECORDINGRESUMED").Value("Connection"))
     End Sub
 
-    ' J16: peers from the equipment's directory and AddDirectory; a monitored peer's state comes as
+    ' Peers from the equipment's directory and AddDirectory; a monitored peer's state comes as
     ' PEERUPDATE until it is unmonitored.
     <Test>
     Public Sub PeersAndTheirMonitoring()
@@ -211,7 +211,7 @@ Public Class TelephonyTests
         End SyncLock
     End Function
 
-    ' J17, J19a: availability set through the equipment, feature codes passed through to it, and the
+    ' Availability set through the equipment, feature codes passed through to it, and the
     ' presence properties read back.
     <Test>
     Public Sub PresenceAndFeatures()
@@ -229,7 +229,7 @@ Public Class TelephonyTests
         Assert.AreEqual("DND", t.Device.GetProperty("LOCKEDSTATES:BUSY"))
     End Sub
 
-    ' J18: with branding Acd, agent login, state change and logout through the equipment; its ACD groups.
+    ' With branding Acd, agent login, state change and logout through the equipment; its ACD groups.
     <Test>
     Public Sub AgentCommandsAndAcdGroups()
         Ready("<Text Key=""Acd"">1</Text>", "<AcdGroups><AcdGroup><Id>G1</Id><Name>Sales</Name></AcdGroup></AcdGroups>")
@@ -244,7 +244,7 @@ Public Class TelephonyTests
         Assert.IsTrue(t.WaitFor(Function() AgentState() = "LOGGEDOUT"))
     End Sub
 
-    ' J13 with branding DeviceAb: contacts saved, found, read, shown and deleted in the equipment.
+    ' With branding DeviceAb: contacts saved, found, read, shown and deleted in the equipment.
     <Test>
     Public Sub ContactsThroughTheEquipment()
         ' No migration dialog at READY, whatever local contacts other tests left.
@@ -272,7 +272,7 @@ Public Class TelephonyTests
         End Try
     End Sub
 
-    ' J12 with branding PbxCallHistory: the call history comes from the equipment, named from the directory.
+    ' With branding PbxCallHistory: the call history comes from the equipment, named from the directory.
     <Test>
     Public Sub CallHistoryFromTheEquipment()
         Ready("<Text Key=""PbxCallHistory"">1</Text>")
